@@ -1,0 +1,22 @@
+Partial Class OPCControlsButton
+
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+            If m_InRuntime AndAlso (Not IsDesignerHosted) Then
+                ModuleOPCSystems.RemoveControlGUID(m_InstanceGUID)
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    Private components As System.ComponentModel.IContainer
+
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        components = New System.ComponentModel.Container
+    End Sub
+
+End Class

@@ -1,0 +1,29 @@
+Imports OPCSystemsInterface
+
+Partial Class OPCControlsPanel
+
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If components IsNot Nothing Then
+                components.Dispose()
+            End If
+            If m_InRuntime Then
+                If Not Me.IsDesignerHosted Then
+                    ModuleOPCSystems.RemoveControlGUID(m_InstanceGUID)
+                End If
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Component Designer
+    'It can be modified using the Component Designer.  Do not modify it
+    'using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        components = New System.ComponentModel.Container
+    End Sub
+
+End Class
