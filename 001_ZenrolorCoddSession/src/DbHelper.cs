@@ -15,8 +15,8 @@ namespace Zenrolor.Codd.Session
 
         /// <summary>
         /// When true, AutoCloseConnection leaves the connection open after each call, and the
-        /// caller must call CloseConnection. Each OpenConnection call resets it, and the
-        /// parameterless overload sets it back to false.
+        /// caller must call CloseConnection, which sets it back to false. The parameterless
+        /// overload keeps it as it is.
         /// </summary>
         bool closeByHandle;
 
@@ -195,7 +195,7 @@ namespace Zenrolor.Codd.Session
         /// </summary>
         public void OpenConnection()
         {
-            OpenConnection(false);
+            OpenConnection(closeByHandle);
         }
         /// <summary>
         /// 关闭数据连接.
@@ -203,6 +203,7 @@ namespace Zenrolor.Codd.Session
         public void CloseConnection()
         {
 
+            closeByHandle = false;
             try
             {
                 dbSession.Connection.Close();
@@ -404,8 +405,7 @@ namespace Zenrolor.Codd.Session
                 // The field is cleared even if Rollback throws, so a later BeginTransaction starts
                 // a new transaction.
                 transaction = null;
-                // Command.Transaction still refers to the finished transaction, so this call does
-                // not close the connection either.
+                dbSession.Command.Transaction = null;
                 AutoCloseConnection();
 
             }
@@ -427,6 +427,7 @@ namespace Zenrolor.Codd.Session
             finally
             {
                 transaction = null;
+                dbSession.Command.Transaction = null;
                 AutoCloseConnection();
 
             }

@@ -69,7 +69,7 @@ Public Class FormTagMessages
                     Dim TempTagMessages(m_TagMessages.Length) As ClassScrollingTextTag
                     If m_TagMessages.Length > 0 Then
                         For Each LocalTagMessage In m_TagMessages
-                            If LocalTagMessage.Order > TagMessage.Order Then
+                            If TagMessageInserted AndAlso LocalTagMessage.Order > TagMessage.Order Then
                                 TempTagMessages(j) = TagMessage
                                 j += 1
                                 TagMessageInserted = False

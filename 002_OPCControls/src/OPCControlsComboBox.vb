@@ -1753,7 +1753,7 @@ Public Property SetValueOperatorEventGroup() As String
 
         ' With no path configured nothing is registered, and m_InRuntime keeps its previous value.
         If ListOfTagsToCheck.GetLength(0) > 0 Then
-            Call OPCSystemsInterface.ModuleOPCSystems.AddControlGUID(ListOfTagsToCheck, m_InstanceGUID, ControlUpdateDelegate)
+            Call ModuleOPCSystems.AddControlGUID(ListOfTagsToCheck, m_InstanceGUID, ControlUpdateDelegate)
             ' Set only after AddControlGUID has returned. UpdateValues and the RemoveControlGUID
             ' call in Dispose both depend on it.
             m_InRuntime = True

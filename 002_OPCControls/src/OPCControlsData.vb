@@ -283,7 +283,7 @@ Public Class OPCControlsData
             Priorities(0) = m_SetValueOperatorEventPriority
             Dim Groups(0) As String
             Groups(0) = m_SetValueOperatorEventGroup
-            OPCSystemsInterface.ModuleOPCSystems.WriteTags(Tags, Values, False, Nothing, True, Descriptions, Priorities, Groups, WriteUserName, WritePassword)
+            ModuleOPCSystems.WriteTags(Tags, Values, False, Nothing, True, Descriptions, Priorities, Groups, WriteUserName, WritePassword)
         Else
             ' Resolves to this class's WriteTags overload, which reaches localWriteTags and from
             ' there the module call.
@@ -314,7 +314,7 @@ Public Class OPCControlsData
             Priorities(0) = m_SetValueOperatorEventPriority
             Dim Groups(0) As String
             Groups(0) = m_SetValueOperatorEventGroup
-            OPCSystemsInterface.ModuleOPCSystems.WriteTags(Tags, Values, True, TimeStamps, True, Descriptions, Priorities, Groups, WriteUserName, WritePassword)
+            ModuleOPCSystems.WriteTags(Tags, Values, True, TimeStamps, True, Descriptions, Priorities, Groups, WriteUserName, WritePassword)
         Else
             WriteTags(Tags, Values, TimeStamps, WriteUserName, WritePassword)
         End If
@@ -349,9 +349,9 @@ Public Class OPCControlsData
                 Priorities(i) = m_SetValueOperatorEventPriority
                 Groups(i) = m_SetValueOperatorEventGroup
             Next
-            OPCSystemsInterface.ModuleOPCSystems.WriteTags(TagArray, ValuesArray, False, Nothing, True, Descriptions, Priorities, Groups, WriteUserName, WritePassword)
+            ModuleOPCSystems.WriteTags(TagArray, ValuesArray, False, Nothing, True, Descriptions, Priorities, Groups, WriteUserName, WritePassword)
         Else
-            OPCSystemsInterface.ModuleOPCSystems.WriteTags(TagArray, ValuesArray, WriteUserName, WritePassword)
+            ModuleOPCSystems.WriteTags(TagArray, ValuesArray, WriteUserName, WritePassword)
         End If
     End Sub
 
@@ -383,9 +383,9 @@ Public Class OPCControlsData
                 Priorities(i) = m_SetValueOperatorEventPriority
                 Groups(i) = m_SetValueOperatorEventGroup
             Next
-            OPCSystemsInterface.ModuleOPCSystems.WriteTags(TagsArray, ValuesArray, True, TimeStampsArray, True, Descriptions, Priorities, Groups, WriteUserName, WritePassword)
+            ModuleOPCSystems.WriteTags(TagsArray, ValuesArray, True, TimeStampsArray, True, Descriptions, Priorities, Groups, WriteUserName, WritePassword)
         Else
-            OPCSystemsInterface.ModuleOPCSystems.WriteTags(TagsArray, ValuesArray, TimeStampsArray, WriteUserName, WritePassword)
+            ModuleOPCSystems.WriteTags(TagsArray, ValuesArray, TimeStampsArray, WriteUserName, WritePassword)
         End If
     End Sub
 
@@ -755,12 +755,14 @@ Public Class OPCControlsData
                 Return ReturnValues
             End If
             If m_SetValueOperatorEvent Then
-                Dim Des(0) As String
-                Des(0) = m_SetValueOperatorEventDescription
-                Dim Pri(0) As Integer
-                Pri(0) = m_SetValueOperatorEventPriority
-                Dim grp(0) As String
-                grp(0) = m_SetValueOperatorEventGroup
+                Dim Des(Count - 1) As String
+                Dim Pri(Count - 1) As Integer
+                Dim grp(Count - 1) As String
+                For i = 0 To (Count - 1)
+                    Des(i) = m_SetValueOperatorEventDescription
+                    Pri(i) = m_SetValueOperatorEventPriority
+                    grp(i) = m_SetValueOperatorEventGroup
+                Next
                 Return SyncWriteWriteValues(Tags, Values, False, Nothing, True, Des, Pri, grp, WriteUserName, WritePassword)
             Else
                 Return SyncWriteWriteValues(Tags, Values, False, Nothing, False, Nothing, Nothing, Nothing, WriteUserName, WritePassword)
@@ -823,12 +825,14 @@ Public Class OPCControlsData
 
 
         If m_SetValueOperatorEvent Then
-            Dim ErrorMessage(0) As String
-            Dim Descriptions(0) As Integer
-            Dim Groups(0) As String
-            ErrorMessage(0) = m_SetValueOperatorEventDescription
-            Descriptions(0) = m_SetValueOperatorEventPriority
-            Groups(0) = m_SetValueOperatorEventGroup
+            Dim ErrorMessage(Count - 1) As String
+            Dim Descriptions(Count - 1) As Integer
+            Dim Groups(Count - 1) As String
+            For i = 0 To (Count - 1)
+                ErrorMessage(i) = m_SetValueOperatorEventDescription
+                Descriptions(i) = m_SetValueOperatorEventPriority
+                Groups(i) = m_SetValueOperatorEventGroup
+            Next
             WriteReturnValues = SyncWriteWriteValues(Tags, Values, False, Nothing, True, ErrorMessage, Descriptions, Groups, WriteUserName, WritePassword)
         Else
             WriteReturnValues = SyncWriteWriteValues(Tags, Values, False, Nothing, False, Nothing, Nothing, Nothing, WriteUserName, WritePassword)

@@ -60,7 +60,7 @@ Public Class OPCControlsLogin
             Return "UserName is blank"
         End If
 
-        Dim SC As New ClassSecEncrypt("YOUR_ENCRYPTION_KEY")
+        Dim SC As New ClassSecEncrypt("ENCRYPTION_KEY_PLACEHOLDER")
         EncryptedPassword = SC.EncryptData(Password)
         ' Passwords are compared in encrypted form, so the stored value must come from the same
         ' key.

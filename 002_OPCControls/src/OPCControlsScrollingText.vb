@@ -3343,7 +3343,7 @@ SkipEnabledEval:
         Dim tmpTM As New FormTagMessages
         tmpTM.TagMessages = m_TagMessages
         If tmpTM.ShowDialog() = DialogResult.OK Then
-            m_TagMessages = tmpTM.TagMessages
+            Text_TagMessages = tmpTM.TagMessages
         End If
     End Sub
 
