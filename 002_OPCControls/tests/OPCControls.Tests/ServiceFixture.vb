@@ -20,6 +20,7 @@ Public Class ServiceFixture
         m_Service = Process.Start(psi)
         Dim ready = m_Service.StandardOutput.ReadLineAsync()
         If Not ready.Wait(30000) OrElse ready.Result Is Nothing Then Throw New TimeoutException("the stand-in service did not start")
+        m_Service.StandardOutput.ReadToEndAsync()
     End Sub
 
     Public Sub [Stop]()
@@ -37,7 +38,7 @@ Public Class ServiceFixture
         Dim reply = svc.SyncGetClientTagData(id)
         svc.RemoveClientTagBroadcasts(id, False)
         Dim packet = CType(reply(2), Object())
-        Return packet(5)
+        Return packet(6)
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose

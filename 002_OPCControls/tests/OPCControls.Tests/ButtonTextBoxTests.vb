@@ -1,0 +1,136 @@
+Imports System.Reflection
+
+<Collection("service")>
+Public Class ButtonTextBoxTests
+    Private ReadOnly m_Data As New OPCControlsData
+
+    ' Waits until the service holds Value for Tag.
+    Private Shared Sub Holds(ByVal Tag As String, ByVal Value As Object)
+        Assert.True(WaitUntil(Function() Value.Equals(ServiceFixture.ServiceValue(Tag))), Tag & " = " & ServiceFixture.ServiceValue(Tag))
+    End Sub
+
+    ' Writes of the library are queued in order: once a later write has arrived, an earlier one has too.
+    Private Sub StillHolds(ByVal Tag As String, ByVal Value As Object)
+        Dim mark = Guid.NewGuid().ToString()
+        m_Data.WriteTag("Recipe.Name.Value", mark)
+        Holds("Recipe.Name.Value", mark)
+        Assert.Equal(Value, ServiceFixture.ServiceValue(Tag))
+    End Sub
+
+    Private Shared Sub Press(ByVal ParamArray Keys() As Button)
+        For Each k In Keys
+            k.PerformClick()
+        Next
+    End Sub
+
+    ' What the operator's mouse click or key press raises on a text box.
+    Private Shared Sub Raise(ByVal c As Control, ByVal Name As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {e})
+    End Sub
+
+    ' Job 1: a fixed value is written on click; the confirm mode writes after OK only, the yes/no mode after Yes only.
+    <Fact>
+    Public Sub ButtonWritesFixedValueAndAfterConfirmOrYes()
+        m_Data.WriteTag("Recipe.Index.Value", 1)
+        Dim btn As New OPCControlsButton With {.SetValueOPCSystems = True, .SetValueOPCSystems_Tag = "Recipe.Index.Value",
+            .SetValueOPCSystemsDataType = OPCControlsButton.DataTypeTypes.IntegerNumber, .SetValueOPCSystemsIntegerValue = 2}
+        Using f = ShowForm(btn)
+            Holds("Recipe.Index.Value", 1)
+            btn.PerformClick()
+            Holds("Recipe.Index.Value", 2)
+
+            btn.SetValueOPCSystemsDataType = OPCControlsButton.DataTypeTypes.IntegerNumberConfirm
+            btn.SetValueOPCSystemsIntegerValue = 3
+            WhenShown(Of FormConfirm)(Sub(d) d.ButtonCancel.PerformClick())
+            btn.PerformClick()
+            StillHolds("Recipe.Index.Value", 2)
+            Dim asked = ""
+            WhenShown(Of FormConfirm)(Sub(d)
+                                          asked = d.TextBoxChangeValue.Text
+                                          d.ButtonOK.PerformClick()
+                                      End Sub)
+            btn.PerformClick()
+            Holds("Recipe.Index.Value", 3)
+            Assert.Equal("Change Value to 3", asked)
+
+            btn.SetValueOPCSystemsDataType = OPCControlsButton.DataTypeTypes.IntegerNumberYesNo
+            btn.SetValueOPCSystemsIntegerValue = 4
+            WhenShown(Of FormYesNo)(Sub(d) d.ButtonNo.PerformClick())
+            btn.PerformClick()
+            StillHolds("Recipe.Index.Value", 3)
+            WhenShown(Of FormYesNo)(Sub(d) d.ButtonYes.PerformClick())
+            btn.PerformClick()
+            Holds("Recipe.Index.Value", 4)
+        End Using
+    End Sub
+
+    ' Job 1: a number keyed on the keypad is written; a letter gives the number error form and no write.
+    <Fact>
+    Public Sub ButtonWritesKeypadEntryAndRejectsLetters()
+        m_Data.WriteTag("Tank.Setpoint.Value", 10.0)
+        Dim btn As New OPCControlsButton With {.SetValueOPCSystems = True, .SetValueOPCSystems_Tag = "Tank.Setpoint.Value",
+            .SetValueOPCSystemsDataType = OPCControlsButton.DataTypeTypes.KeyPadEntryFloat}
+        Using f = ShowForm(btn)
+            Holds("Tank.Setpoint.Value", 10.0)
+            WhenShown(Of FormDataEntryOPCControls)(Sub(d) Press(d.Button1, d.Button2, d.ButtonPeriod, d.Button5, d.ButtonEnter))
+            btn.PerformClick()
+            Holds("Tank.Setpoint.Value", 12.5)
+
+            Dim errorShown = False
+            WhenShown(Of FormDataEntryOPCControls)(Sub(d)
+                                                       d.TextBoxValue.Text = "x"
+                                                       d.ButtonEnter.PerformClick()
+                                                   End Sub)
+            WhenShown(Of FormNumberErrorOPCControls)(Sub(d)
+                                                         errorShown = True
+                                                         d.ButtonOK.PerformClick()
+                                                     End Sub)
+            btn.PerformClick()
+            Assert.True(errorShown)
+            StillHolds("Tank.Setpoint.Value", 12.5)
+        End Using
+    End Sub
+
+    ' Job 2: the text box shows its tag's value, writes what is typed on Enter and what is keyed on its click keypad.
+    <Fact>
+    Public Sub TextBoxShowsValueAndWritesEnteredValue()
+        m_Data.WriteTag("Tank.Setpoint.Value", 20.0)
+        Dim tb As New OPCControlsTextBox With {.TextOPCSystems_Tag = "Tank.Setpoint.Value"}
+        ' The first control takes the focus: the box shows no update while it has the focus.
+        Using f = ShowForm(New Button, tb)
+            Assert.True(WaitUntil(Function() tb.Text = "20.000"), tb.Text)
+            tb.Text = "33.5"
+            Raise(tb, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+            Holds("Tank.Setpoint.Value", 33.5)
+
+            tb.TextOPCSystemsSendValueWithKeyboardOnClick = True
+            WhenShown(Of FormDataEntryOPCControls)(Sub(d) Press(d.Button4, d.Button1, d.ButtonEnter))
+            Raise(tb, "OnClick", EventArgs.Empty)
+            Holds("Tank.Setpoint.Value", 41.0)
+            Assert.True(WaitUntil(Function() tb.Text = "41.000"), tb.Text)
+        End Using
+    End Sub
+
+    ' Job 3: the keyboards type letters in the case Shift and Caps Lock give, Shift's symbols, and the text is written.
+    <Fact>
+    Public Sub KeyboardsTypeWithShiftAndCapsLock()
+        m_Data.WriteTag("Recipe.Name.Value", "start")
+        Dim btn As New OPCControlsButton With {.SetValueOPCSystems = True, .SetValueOPCSystems_Tag = "Recipe.Name.Value",
+            .SetValueOPCSystemsDataType = OPCControlsButton.DataTypeTypes.KeyBoardTextSmall}
+        Dim tb As New OPCControlsTextBox With {.TextOPCSystems_Tag = "Recipe.Name.Value", .TextOPCSystemsSendValueWithKeyboardOnClick = True,
+            .TextOPCSystemsSendValueWithKeyboardType = OPCControlsTextBox.KeyPadTypes.KeyBoardTextMedium}
+        Using f = ShowForm(btn, tb)
+            Holds("Recipe.Name.Value", "start")
+            ' Caps Lock starts on: Shift+A, B, Caps Lock off, C, Shift+D, Shift+1, 2.
+            WhenShown(Of FormKeyboard)(Sub(k) Press(k.ButtonShiftLeft, k.ButtonA, k.ButtonB, k.ButtonCapLocks, k.ButtonC,
+                k.ButtonShiftRight, k.ButtonD, k.ButtonShiftLeft, k.Button1, k.Button2, k.ButtonEnter))
+            btn.PerformClick()
+            Holds("Recipe.Name.Value", "aBcD!2")
+
+            WhenShown(Of FormKeyboardMedium)(Sub(k) Press(k.ButtonShiftLeft, k.ButtonA, k.ButtonB, k.ButtonCapLocks, k.ButtonC,
+                k.ButtonShiftRight, k.ButtonD, k.ButtonShiftLeft, k.Button1, k.Button2, k.ButtonSpace, k.ButtonE, k.ButtonEnter))
+            Raise(tb, "OnClick", EventArgs.Empty)
+            Holds("Recipe.Name.Value", "aBcD!2 e")
+        End Using
+    End Sub
+End Class
