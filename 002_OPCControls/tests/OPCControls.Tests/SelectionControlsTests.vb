@@ -1,0 +1,61 @@
+<Collection("service")>
+Public Class SelectionControlsTests
+    ' Job 4: the operator's click writes the configured value: the check box (once its Checked tag
+    ' has reported) the value for its new Checked state, the radio button its Checked value.
+    <Fact>
+    Public Sub CheckBoxAndRadioButtonWriteTheirValueOnClick()
+        Dim data As New OPCControlsData
+        data.WriteTag("Pump1.Running.Value", False)
+        data.WriteTag("Recipe.Name.Value", "Batch A")
+        Dim box As New OPCControlsCheckBox With {.CheckedOPCSystems_Tag = "Pump1.Running.Value",
+            .SetValueOPCSystems_Tag = "Pump1.Running.Value", .SetValueOPCSystems = True}
+        Dim radio As New OPCControlsRadioButton With {.SetValueOPCSystems_Tag = "Recipe.Name.Value", .SetValueOPCSystems = True,
+            .SetValueOPCSystemsDataType = OPCControlsRadioButton.DataTypeTypes.TextString, .SetValueOPCSystemsStringValueChecked = "Batch R"}
+        Using f = ShowForm(box, radio)
+            Assert.True(WaitUntil(Function() Not box.Checked))
+            OperatorClick(box)
+            Assert.True(WaitUntil(Function() ServiceFixture.ServiceValue("Pump1.Running.Value").Equals(True)))
+            OperatorClick(radio)
+            Assert.True(WaitUntil(Function() ServiceFixture.ServiceValue("Recipe.Name.Value").Equals("Batch R")))
+        End Using
+    End Sub
+
+    ' Job 5: combo box and list box select the tag's index and write the operator's selection.
+    <Fact>
+    Public Sub ComboBoxAndListBoxFollowIndexAndWriteSelection()
+        Dim data As New OPCControlsData
+        data.WriteTag("Recipe.Index.Value", 1)
+        Dim combo As New OPCControlsComboBox
+        Dim list As New OPCControlsListBox
+        combo.Items.AddRange(New Object() {"A", "B", "C"})
+        list.Items.AddRange(New Object() {"A", "B", "C"})
+        For Each c As Object In New Object() {combo, list}
+            c.SelectedIndexOPCSystems_Tag = "Recipe.Index.Value"
+            c.SetValueOPCSystems = True
+        Next
+        Using f = ShowForm(New Button, combo, list)
+            Assert.True(WaitUntil(Function() combo.SelectedIndex = 1 AndAlso list.SelectedIndex = 1))
+            combo.Focus()
+            combo.SelectedIndex = 2
+            Assert.True(WaitUntil(Function() ServiceFixture.ServiceValue("Recipe.Index.Value").Equals(2)))
+            list.Focus()
+            list.SelectedIndex = 0
+            Assert.True(WaitUntil(Function() ServiceFixture.ServiceValue("Recipe.Index.Value").Equals(0)))
+            Assert.True(WaitUntil(Function() combo.SelectedIndex = 0))
+        End Using
+    End Sub
+End Class
+
+' What the operator's hand does to a control, through the control's own protected handlers.
+Friend Module OperatorInput
+    Sub Raise(ByVal c As Control, ByVal Handler As String, ByVal e As Object)
+        c.GetType().GetMethod(Handler, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, New Object() {e})
+    End Sub
+
+    ' A left click at the control's centre, as the window system delivers it.
+    Sub OperatorClick(ByVal c As Control)
+        Dim at As New IntPtr((c.Height \ 2) << 16 Or (c.Width \ 2))
+        Raise(c, "WndProc", Message.Create(c.Handle, &H201, New IntPtr(1), at))
+        Raise(c, "WndProc", Message.Create(c.Handle, &H202, IntPtr.Zero, at))
+    End Sub
+End Module
