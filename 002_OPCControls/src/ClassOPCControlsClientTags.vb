@@ -401,6 +401,7 @@ Public Class ClassOPCControlsClientTags
         'now set lastWatchdogDateTime to Now
         m_LastWatchDogDateTime = dtNew
         dtOld = dtNew.AddSeconds(0 - iWatchDogRate)
+        SyncLock colPendingOPCSystems.SyncRoot
         SyncLock colNetworkNodeInfo.SyncRoot 'called from Timer and session threads. One at a time please.
             For Each de In colNetworkNodeInfo
                 winfo = de.Value
@@ -443,6 +444,7 @@ Public Class ClassOPCControlsClientTags
                     End If
                 End If
             Next
+        End SyncLock
         End SyncLock
     End Sub
 
@@ -662,6 +664,9 @@ Public Class ClassOPCControlsClientTags
                                     If HasAlias = True Then
                                         clientTagDataQueue.Enqueue(New ClassClientTagsData(atcIN(i + 2), NodeOriginal))
                                     End If
+                                    For Each aliasNode As String In GetOriginalNetworkNodes(NetworkNode.ToUpper)
+                                        If aliasNode <> NetworkNode Then clientTagDataQueue.Enqueue(New ClassClientTagsData(atcIN(i + 2), aliasNode))
+                                    Next
                                 Next
                             End SyncLock
                         End If
@@ -1021,6 +1026,7 @@ SkipThisOne2:
                             ' Gives the node 30 s of grace before the watchdog can mark it stale.
                             ConnectedNodeInfo.LastUpdateDateTime = Now.AddSeconds(30)
                             ConnectedNodeInfo.ClientPacketRate = ClientPacketRate
+                            ConnectedNodeInfo.Connected = True
                         End If
                         iFastestRate = 10000
                         For Each ConnectedNodeInfo In colNetworkNodeInfo.Values

@@ -8,6 +8,7 @@ Partial Class OPCControlsScrollingText
             If Not (components Is Nothing) Then
                 components.Dispose()
             End If
+            ProcessValuesTimer.Dispose()
             If (m_InRuntime) Then
                 If Not IsDesignerHosted() Then
                     ModuleOPCSystems.RemoveControlGUID(m_InstanceGUID)
