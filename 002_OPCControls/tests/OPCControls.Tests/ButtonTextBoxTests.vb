@@ -64,7 +64,7 @@ Public Class ButtonTextBoxTests
         End Using
     End Sub
 
-    ' Job 1: a number keyed on the keypad is written; a letter gives the number error form and no write.
+    ' Job 1: a number keyed on the keypad (or the small one) is written; a letter gives the number error form and no write.
     <Fact>
     Public Sub ButtonWritesKeypadEntryAndRejectsLetters()
         m_Data.WriteTag("Tank.Setpoint.Value", 10.0)
@@ -75,7 +75,12 @@ Public Class ButtonTextBoxTests
             WhenShown(Of FormDataEntryOPCControls)(Sub(d) Press(d.Button1, d.Button2, d.ButtonPeriod, d.Button5, d.ButtonEnter))
             btn.PerformClick()
             Holds("Tank.Setpoint.Value", 12.5)
+            btn.SetValueOPCSystemsDataType = OPCControlsButton.DataTypeTypes.KeyPadEntrySmallInteger
+            WhenShown(Of FormDataEntrySmall)(Sub(d) Press(d.ButtonMinus, d.Button7, d.ButtonEnter))
+            btn.PerformClick()
+            Holds("Tank.Setpoint.Value", -7.0)
 
+            btn.SetValueOPCSystemsDataType = OPCControlsButton.DataTypeTypes.KeyPadEntryFloat
             Dim errorShown = False
             WhenShown(Of FormDataEntryOPCControls)(Sub(d)
                                                        d.TextBoxValue.Text = "x"
@@ -87,7 +92,7 @@ Public Class ButtonTextBoxTests
                                                      End Sub)
             btn.PerformClick()
             Assert.True(errorShown)
-            StillHolds("Tank.Setpoint.Value", 12.5)
+            StillHolds("Tank.Setpoint.Value", -7.0)
         End Using
     End Sub
 
