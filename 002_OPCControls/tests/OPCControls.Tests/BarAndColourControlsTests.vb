@@ -14,13 +14,13 @@ Public Class BarAndColourControlsTests
             track.Focus()
             track.Value = 55
             Raise(track, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
-            Assert.True(WaitUntil(Function() ServiceFixture.ServiceValue("Tank.Setpoint.Value").Equals(55.0)))
+            Holds("Tank.Setpoint.Value", 55.0)
             hbar.Value = 60
             Raise(hbar, "OnScroll", New ScrollEventArgs(ScrollEventType.EndScroll, 60))
-            Assert.True(WaitUntil(Function() ServiceFixture.ServiceValue("Tank.Setpoint.Value").Equals(60.0)))
+            Holds("Tank.Setpoint.Value", 60.0)
             vbar.Value = 70
             Raise(vbar, "OnScroll", New ScrollEventArgs(ScrollEventType.EndScroll, 70))
-            Assert.True(WaitUntil(Function() ServiceFixture.ServiceValue("Tank.Setpoint.Value").Equals(70.0)))
+            Holds("Tank.Setpoint.Value", 70.0)
             Assert.True(WaitUntil(Function() hbar.Value = 70))
         End Using
     End Sub

@@ -1,13 +1,6 @@
-Imports System.Reflection
-
 <Collection("service")>
 Public Class ButtonTextBoxTests
     Private ReadOnly m_Data As New OPCControlsData
-
-    ' Waits until the service holds Value for Tag.
-    Private Shared Sub Holds(ByVal Tag As String, ByVal Value As Object)
-        Assert.True(WaitUntil(Function() Value.Equals(ServiceFixture.ServiceValue(Tag))), Tag & " = " & ServiceFixture.ServiceValue(Tag))
-    End Sub
 
     ' Writes of the library are queued in order: once a later write has arrived, an earlier one has too.
     Private Sub StillHolds(ByVal Tag As String, ByVal Value As Object)
@@ -21,11 +14,6 @@ Public Class ButtonTextBoxTests
         For Each k In Keys
             k.PerformClick()
         Next
-    End Sub
-
-    ' What the operator's mouse click or key press raises on a text box.
-    Private Shared Sub Raise(ByVal c As Control, ByVal Name As String, ByVal e As EventArgs)
-        GetType(Control).GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {e})
     End Sub
 
     ' Job 1: a fixed value is written on click; the confirm mode writes after OK only, the yes/no mode after Yes only.

@@ -1,5 +1,4 @@
 Imports System.ComponentModel
-Imports System.Reflection
 Imports System.Windows.Forms.Design
 
 <Collection("service")>
@@ -32,14 +31,18 @@ Public Class EditorTests
         Return Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = Text)
     End Function
 
-    ' As an operator: the local service, expand the group and the tag, its Value parameter, Add.
-    Private Shared Sub AddMessage(ByVal d As FormTagMessages, ByVal Group As String, ByVal Tag As String)
-        d.TreeViewServices.SelectedNode = Child(d.TreeViewServices.Nodes, "Local")
-        Dim g = Child(d.TreeViewTags.Nodes, Group)
+    ' As an operator: the local service, expand the group and the tag, select its Value parameter.
+    Private Shared Sub SelectValue(ByVal Services As TreeView, ByVal Tags As TreeView, ByVal Group As String, ByVal Tag As String)
+        Services.SelectedNode = Child(Services.Nodes, "Local")
+        Dim g = Child(Tags.Nodes, Group)
         g.Expand()
         Dim t = Child(g.Nodes, Tag)
         t.Expand()
-        d.TreeViewTags.SelectedNode = Child(t.Nodes, "Value")
+        Tags.SelectedNode = Child(t.Nodes, "Value")
+    End Sub
+
+    Private Shared Sub AddMessage(ByVal d As FormTagMessages, ByVal Group As String, ByVal Tag As String)
+        SelectValue(d.TreeViewServices, d.TreeViewTags, Group, Tag)
         d.ButtonAddTagMessage.PerformClick()
     End Sub
 
@@ -51,12 +54,7 @@ Public Class EditorTests
         Using f = ShowForm(label)
             WhenShown(Of FormBrowseTagParameterOPCControls)(
                 Sub(d)
-                    d.TreeViewServices.SelectedNode = Child(d.TreeViewServices.Nodes, "Local")
-                    Dim g = Child(d.TreeViewTags.Nodes, "Tank")
-                    g.Expand()
-                    Dim t = Child(g.Nodes, "Level")
-                    t.Expand()
-                    d.TreeViewTags.SelectedNode = Child(t.Nodes, "Value")
+                    SelectValue(d.TreeViewServices, d.TreeViewTags, "Tank", "Level")
                     d.ButtonOK.PerformClick()
                 End Sub)
             Dim host As New EditorHost With {.Instance = label}
@@ -98,7 +96,7 @@ Public Class EditorTests
                                               AddMessage(d, "Recipe", "Index")
                                               d.ButtonOK.PerformClick()
                                           End Sub)
-            GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(st, {EventArgs.Empty})
+            Raise(st, "OnDoubleClick", EventArgs.Empty)
             Assert.True(WaitUntil(Function() st.Text.StartsWith("Recipe Index 7  -  ")), st.Text)
         End Using
     End Sub

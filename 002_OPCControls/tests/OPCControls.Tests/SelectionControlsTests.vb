@@ -14,9 +14,9 @@ Public Class SelectionControlsTests
         Using f = ShowForm(box, radio)
             Assert.True(WaitUntil(Function() Not box.Checked))
             OperatorClick(box)
-            Assert.True(WaitUntil(Function() ServiceFixture.ServiceValue("Pump1.Running.Value").Equals(True)))
+            Holds("Pump1.Running.Value", True)
             OperatorClick(radio)
-            Assert.True(WaitUntil(Function() ServiceFixture.ServiceValue("Recipe.Name.Value").Equals("Batch R")))
+            Holds("Recipe.Name.Value", "Batch R")
         End Using
     End Sub
 
@@ -37,25 +37,11 @@ Public Class SelectionControlsTests
             Assert.True(WaitUntil(Function() combo.SelectedIndex = 1 AndAlso list.SelectedIndex = 1))
             combo.Focus()
             combo.SelectedIndex = 2
-            Assert.True(WaitUntil(Function() ServiceFixture.ServiceValue("Recipe.Index.Value").Equals(2)))
+            Holds("Recipe.Index.Value", 2)
             list.Focus()
             list.SelectedIndex = 0
-            Assert.True(WaitUntil(Function() ServiceFixture.ServiceValue("Recipe.Index.Value").Equals(0)))
+            Holds("Recipe.Index.Value", 0)
             Assert.True(WaitUntil(Function() combo.SelectedIndex = 0))
         End Using
     End Sub
 End Class
-
-' What the operator's hand does to a control, through the control's own protected handlers.
-Friend Module OperatorInput
-    Sub Raise(ByVal c As Control, ByVal Handler As String, ByVal e As Object)
-        c.GetType().GetMethod(Handler, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, New Object() {e})
-    End Sub
-
-    ' A left click at the control's centre, as the window system delivers it.
-    Sub OperatorClick(ByVal c As Control)
-        Dim at As New IntPtr((c.Height \ 2) << 16 Or (c.Width \ 2))
-        Raise(c, "WndProc", Message.Create(c.Handle, &H201, New IntPtr(1), at))
-        Raise(c, "WndProc", Message.Create(c.Handle, &H202, IntPtr.Zero, at))
-    End Sub
-End Module

@@ -76,6 +76,23 @@ Public Module Ui
         Return f
     End Function
 
+    ' Waits until the service holds Value for Tag.
+    Public Sub Holds(ByVal Tag As String, ByVal Value As Object)
+        Assert.True(WaitUntil(Function() Value.Equals(ServiceFixture.ServiceValue(Tag))), Tag & " = " & ServiceFixture.ServiceValue(Tag))
+    End Sub
+
+    ' What the operator's hand raises on a control, through the control's own protected handler.
+    Public Sub Raise(ByVal c As Control, ByVal Handler As String, ByVal e As Object)
+        c.GetType().GetMethod(Handler, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, New Object() {e})
+    End Sub
+
+    ' A left click at the control's centre, as the window system delivers it.
+    Public Sub OperatorClick(ByVal c As Control)
+        Dim at As New IntPtr((c.Height \ 2) << 16 Or (c.Width \ 2))
+        Raise(c, "WndProc", Message.Create(c.Handle, &H201, New IntPtr(1), at))
+        Raise(c, "WndProc", Message.Create(c.Handle, &H202, IntPtr.Zero, at))
+    End Sub
+
     ' When a dialog of type T opens (the caller then shows it modally), Answer is run on it.
     Public Sub WhenShown(Of T As Form)(ByVal Answer As Action(Of T))
         Dim tm As New Timer With {.Interval = 50}
