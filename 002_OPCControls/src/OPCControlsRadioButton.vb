@@ -3855,8 +3855,9 @@ Public Class OPCControlsRadioButton : Inherits System.Windows.Forms.RadioButton
     End Sub
 
     ''' <summary>
-    ''' Writes the configured value for SetValueOPCSystemsDataType to SetValueOPCSystems_Tag. Three
-    ''' conditions must hold: m_EnableSetValue, SetValueOPCSystems True, and a non-empty path. Every
+    ''' Writes the configured value for SetValueOPCSystemsDataType to SetValueOPCSystems_Tag. Four
+    ''' conditions must hold: m_EnableSetValue, SetValueOPCSystems True, a non-empty path, and Checked;
+    ''' an unchecked button writes nothing. Every
     ''' exception in the write is swallowed, so a failed write leaves no trace here.
     ''' </summary>
     Private Sub WriteValue()
@@ -3879,7 +3880,7 @@ Public Class OPCControlsRadioButton : Inherits System.Windows.Forms.RadioButton
 
                     Case DataTypeTypes.FloatNumber
 
-                        ' The configured value is taken only while Checked is True.
+                        ' The configured value is taken, and written below, only while Checked is True.
                         If Checked Then
                             Value = m_SetValueFloatValueChecked
                         End If
@@ -3908,7 +3909,7 @@ Public Class OPCControlsRadioButton : Inherits System.Windows.Forms.RadioButton
 
                 End Select
 
-                If Enabled Then
+                If Enabled AndAlso Checked Then
                     ' Single-element arrays: one path and one value per write.
                     Dim TagPaths(0) As String, TagValues(0) As Object
                     TagPaths(0) = TagPath

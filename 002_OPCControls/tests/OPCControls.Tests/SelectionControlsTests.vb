@@ -1,7 +1,8 @@
 <Collection("service")>
 Public Class SelectionControlsTests
     ' Job 4: the operator's click writes the configured value: the check box (once its Checked tag
-    ' has reported) the value for its new Checked state, the radio button its Checked value.
+    ' has reported) the value for its new Checked state, the radio button its Checked value; a
+    ' right-click on the unchecked radio button writes nothing.
     <Fact>
     Public Sub CheckBoxAndRadioButtonWriteTheirValueOnClick()
         Dim data As New OPCControlsData
@@ -13,8 +14,10 @@ Public Class SelectionControlsTests
             .SetValueOPCSystemsDataType = OPCControlsRadioButton.DataTypeTypes.TextString, .SetValueOPCSystemsStringValueChecked = "Batch R"}
         Using f = ShowForm(box, radio)
             Assert.True(WaitUntil(Function() Not box.Checked))
+            OperatorClick(radio, True)
             OperatorClick(box)
             Holds("Pump1.Running.Value", True)
+            Assert.Equal("Batch A", ServiceFixture.ServiceValue("Recipe.Name.Value"))
             OperatorClick(radio)
             Holds("Recipe.Name.Value", "Batch R")
         End Using

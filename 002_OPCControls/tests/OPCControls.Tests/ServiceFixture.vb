@@ -86,11 +86,12 @@ Public Module Ui
         c.GetType().GetMethod(Handler, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, New Object() {e})
     End Sub
 
-    ' A left click at the control's centre, as the window system delivers it.
-    Public Sub OperatorClick(ByVal c As Control)
+    ' A left (or right) click at the control's centre, as the window system delivers it.
+    Public Sub OperatorClick(ByVal c As Control, Optional ByVal RightButton As Boolean = False)
         Dim at As New IntPtr((c.Height \ 2) << 16 Or (c.Width \ 2))
-        Raise(c, "WndProc", Message.Create(c.Handle, &H201, New IntPtr(1), at))
-        Raise(c, "WndProc", Message.Create(c.Handle, &H202, IntPtr.Zero, at))
+        Dim down = If(RightButton, &H204, &H201)
+        Raise(c, "WndProc", Message.Create(c.Handle, down, New IntPtr(If(RightButton, 2, 1)), at))
+        Raise(c, "WndProc", Message.Create(c.Handle, down + 1, IntPtr.Zero, at))
     End Sub
 
     ' When a dialog of type T opens (the caller then shows it modally), Answer is run on it.
