@@ -649,6 +649,16 @@ Public Class ClassOPCControlsClientTags
                         atcIN = objOPCSystems.SyncGetClientTagData(NodeOriginal & InstanceGUID)
                     End If
                     If atcIN Is Nothing = False Then
+                        ' The destination serves every node name whose alias-resolved name is
+                        ' NodeOriginal, compared without letter case.
+                        Dim ServedNodes As New ArrayList
+                        SyncLock colNetworkNodeInfo.SyncRoot
+                            For Each de As DictionaryEntry In colNetworkNodeInfo
+                                Dim Resolved As String = GetNetworkNodeAlias(de.Key)
+                                If Resolved = "" Then Resolved = de.Key
+                                If String.Compare(Resolved, NodeOriginal, True) = 0 Then ServedNodes.Add(de.Value)
+                            Next
+                        End SyncLock
                         ' Reply layout: element 1 holds the number of packets, and the packets
                         ' start at element 2.
                         index1 = atcIN(0)
@@ -656,22 +666,25 @@ Public Class ClassOPCControlsClientTags
                         If iClients > 0 Then
                             SyncLock clientTagDataQueue.SyncRoot
                                 For i As Integer = 0 To iClients - 1
-                                    ' Each packet is queued under the node name, and also under
-                                    ' its alias when one exists. ProcessValues prefixes tag names
-                                    ' with the queued node name, so controls that use either name
-                                    ' receive the values.
+                                    ' Each packet is queued under the node name, under its alias
+                                    ' when one exists, and under every other name the destination
+                                    ' serves. ProcessValues prefixes tag names with the queued node
+                                    ' name, so controls that use any of these names receive the values.
                                     clientTagDataQueue.Enqueue(New ClassClientTagsData(atcIN(i + 2), NetworkNode))
                                     If HasAlias = True Then
                                         clientTagDataQueue.Enqueue(New ClassClientTagsData(atcIN(i + 2), NodeOriginal))
                                     End If
-                                    For Each aliasNode As String In GetOriginalNetworkNodes(NetworkNode.ToUpper)
-                                        If aliasNode <> NetworkNode Then clientTagDataQueue.Enqueue(New ClassClientTagsData(atcIN(i + 2), aliasNode))
+                                    For Each ServedNode As ClassClientTagsNetworkNodeInfo In ServedNodes
+                                        If ServedNode.NetworkNode <> NetworkNode AndAlso ServedNode.NetworkNode <> NodeOriginal Then clientTagDataQueue.Enqueue(New ClassClientTagsData(atcIN(i + 2), ServedNode.NetworkNode))
                                     Next
                                 Next
                             End SyncLock
                         End If
-                        ' Any non-null reply counts as a heartbeat, even one with zero packets.
-                        wInfo.LastUpdateDateTime = Now
+                        ' Any non-null reply counts as a heartbeat, even one with zero packets, for
+                        ' every name the destination serves.
+                        For Each ServedNode As ClassClientTagsNetworkNodeInfo In ServedNodes
+                            ServedNode.LastUpdateDateTime = Now
+                        Next
                     Else
                         wInfo.Connected = False
                         ' An empty reply backdates the node by 2 minutes. Any watchdog timeout

@@ -103,8 +103,9 @@ Public Class ClassOPCSystemsService
         Return packet
     End Function
 
-    ' AllTags, when given, becomes the destination's set; NewTags are added to it. A packet brings
-    ' the current values of NewTags, or of the whole set when RefreshAll is True.
+    ' AllTags, when given, and NewTags are added to the destination's set: one destination serves
+    ' every node name aliased to the node, and each name sends only its own full list. A packet
+    ' brings the current values of NewTags, or of the whole set when RefreshAll is True.
     Private Sub Subscribe(ByVal DestinationID As String, ByVal NewTags() As String, ByVal AllTags() As String, ByVal RefreshAll As Boolean, ByVal Wrapper As BroadcastClientDataWrapper)
         SyncLock m_Lock
             Dim d As ClassDestination = m_Destinations(DestinationID)
@@ -114,7 +115,6 @@ Public Class ClassOPCSystemsService
             End If
             If Wrapper IsNot Nothing Then d.Wrapper = Wrapper
             If AllTags IsNot Nothing Then
-                d.Tags.Clear()
                 AddTags(d.Tags, AllTags)
             End If
             AddTags(d.Tags, NewTags)

@@ -6,21 +6,30 @@ Public Class NetworkTests
         m_Service = Service
     End Sub
 
-    ' Job 11: a tag on a made-up node, aliased to this machine, shows the value, also while the
-    ' same tag is shown under this machine's own name (then both names share one connection). The
-    ' alias stays (process-wide), so the made-up name is never looked up.
+    ' Job 11: tags on a made-up node aliased to this machine, also written in other letter case,
+    ' show their values on one form with a tag under this machine's own name (one destination on
+    ' the service serves all these names). Each change on the service reaches its label, and no
+    ' label shows bad quality while the service answers, past the watchdog time. The alias stays
+    ' (process-wide), so the made-up name is never looked up.
     <Fact>
     Public Sub AliasedNodeShowsValue()
         Dim nodes As New OPCControlsNetworkNodes
         nodes.AddNetworkNodeAlias("PLANT7", "localhost")
         Dim data As New OPCControlsData
-        data.WriteTag("Tank.Setpoint.Value", 17.5)
-        Dim local As New OPCControlsLabel With {.TextOPCSystems_Tag = "Tank.Setpoint.Value"}
-        Using f = ShowForm(local)
-            Assert.True(WaitUntil(Function() local.Text = "17.500"), local.Text)
-            Dim aliased As New OPCControlsLabel With {.TextOPCSystems_Tag = "\\PLANT7\Tank.Setpoint.Value"}
-            f.Controls.Add(aliased)
-            Assert.True(WaitUntil(Function() aliased.Text = "17.500"), aliased.Text)
+        Dim local As New OPCControlsLabel With {.TextOPCSystems_Tag = "Tank.Level.Value"}
+        Dim aliased As New OPCControlsLabel With {.TextOPCSystems_Tag = "\\PLANT7\Tank.Setpoint.Value"}
+        Dim lowerCase As New OPCControlsLabel With {.TextOPCSystems_Tag = "\\plant7\Recipe.Name.Value"}
+        Dim labels = {local, aliased, lowerCase}
+        Using f = ShowForm(labels)
+            For round = 1 To 6
+                data.WriteTag("Tank.Level.Value", round + 0.5)
+                data.WriteTag("Tank.Setpoint.Value", round + 10.5)
+                data.WriteTag("Recipe.Name.Value", "Batch " & round)
+                Dim shows = Function() local.Text = (round + 0.5).ToString("0.000") AndAlso aliased.Text = (round + 10.5).ToString("0.000") AndAlso lowerCase.Text = "Batch " & round
+                Assert.True(WaitUntil(shows), String.Join(" | ", labels.Select(Function(l) l.Text)))
+                ' held, with no bad quality, while the service answers
+                Assert.False(WaitUntil(Function() Not shows(), 2500), String.Join(" | ", labels.Select(Function(l) l.Text)))
+            Next
         End Using
     End Sub
 
