@@ -649,16 +649,7 @@ Public Class ClassOPCControlsClientTags
                         atcIN = objOPCSystems.SyncGetClientTagData(NodeOriginal & InstanceGUID)
                     End If
                     If atcIN Is Nothing = False Then
-                        ' The destination serves every node name whose alias-resolved name is
-                        ' NodeOriginal, compared without letter case.
-                        Dim ServedNodes As New ArrayList
-                        SyncLock colNetworkNodeInfo.SyncRoot
-                            For Each de As DictionaryEntry In colNetworkNodeInfo
-                                Dim Resolved As String = GetNetworkNodeAlias(de.Key)
-                                If Resolved = "" Then Resolved = de.Key
-                                If String.Compare(Resolved, NodeOriginal, True) = 0 Then ServedNodes.Add(de.Value)
-                            Next
-                        End SyncLock
+                        Dim ServedNodes As ArrayList = GetServedNetworkNodes(NodeOriginal)
                         ' Reply layout: element 1 holds the number of packets, and the packets
                         ' start at element 2.
                         index1 = atcIN(0)
@@ -681,9 +672,10 @@ Public Class ClassOPCControlsClientTags
                             End SyncLock
                         End If
                         ' Any non-null reply counts as a heartbeat, even one with zero packets, for
-                        ' every name the destination serves.
+                        ' every connected name the destination serves; a name still to reconnect is
+                        ' left to the watchdog, which retries it.
                         For Each ServedNode As ClassClientTagsNetworkNodeInfo In ServedNodes
-                            ServedNode.LastUpdateDateTime = Now
+                            If ServedNode.Connected Then ServedNode.LastUpdateDateTime = Now
                         Next
                     Else
                         wInfo.Connected = False
@@ -699,6 +691,21 @@ Public Class ClassOPCControlsClientTags
         Catch ex As Exception
         End Try
         Return NetworkNode
+    End Function
+
+    ' Every node name whose alias-resolved name is Node, compared without letter case: one
+    ' destination on the service serves all of them.
+    Private Function GetServedNetworkNodes(ByVal Node As String) As ArrayList
+        Dim ServedNodes As New ArrayList
+        Dim Resolved As String
+        SyncLock colNetworkNodeInfo.SyncRoot
+            For Each de As DictionaryEntry In colNetworkNodeInfo
+                Resolved = GetNetworkNodeAlias(de.Key)
+                If Resolved = "" Then Resolved = de.Key
+                If String.Compare(Resolved, Node, True) = 0 Then ServedNodes.Add(de.Value)
+            Next
+        End SyncLock
+        Return ServedNodes
     End Function
 
     Friend Sub UpdateValues(ByVal tagClientsData() As Object, ByVal NetworkNode As String)
@@ -1243,6 +1250,15 @@ SkipThisOne2:
                                     ' without an exception.
                                     ConnectedNodeInfo.Connected = True
                                 End If
+                                ' A name that joined this attempt, all its tags sent with it, is
+                                ' connected with it.
+                                For Each ConnectedNodeInfo In GetServedNetworkNodes(NewOPCSystemsConnectionInfo.NetworkNode)
+                                    If ConnectedNodeInfo.Connected = False AndAlso ConnectedNodeInfo.SourceTags.All(Function(t) NewOPCSystemsConnectionInfo.SourceTags.Contains(t)) Then
+                                        ConnectedNodeInfo.OPCSystemsVersion = iVer
+                                        ConnectedNodeInfo.ClientPacketRate = ClientPacketRate
+                                        ConnectedNodeInfo.Connected = True
+                                    End If
+                                Next
                                 iFastestRate = 10000
                                 For Each ConnectedNodeInfo In colNetworkNodeInfo.Values
                                     If iFastestRate > ConnectedNodeInfo.ClientPacketRate Then iFastestRate = ConnectedNodeInfo.ClientPacketRate

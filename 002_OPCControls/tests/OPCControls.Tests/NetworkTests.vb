@@ -25,7 +25,8 @@ Public Class NetworkTests
                 data.WriteTag("Tank.Level.Value", round + 0.5)
                 data.WriteTag("Tank.Setpoint.Value", round + 10.5)
                 data.WriteTag("Recipe.Name.Value", "Batch " & round)
-                Dim shows = Function() local.Text = (round + 0.5).ToString("0.000") AndAlso aliased.Text = (round + 10.5).ToString("0.000") AndAlso lowerCase.Text = "Batch " & round
+                Dim levelText = (round + 0.5).ToString("0.000"), setpointText = (round + 10.5).ToString("0.000"), nameText = "Batch " & round
+                Dim shows = Function() local.Text = levelText AndAlso aliased.Text = setpointText AndAlso lowerCase.Text = nameText
                 Assert.True(WaitUntil(shows), String.Join(" | ", labels.Select(Function(l) l.Text)))
                 ' held, with no bad quality, while the service answers
                 Assert.False(WaitUntil(Function() Not shows(), 2500), String.Join(" | ", labels.Select(Function(l) l.Text)))
