@@ -88,19 +88,20 @@ Public Class ClassOPCControlsClientTags
         End SyncLock
 
         For Each TestNode In Keys
+            FoundTest = False
             SyncLock colNetworkNodeInfo.SyncRoot
                 If colNetworkNodeInfo.Count > 0 Then
                     For Each de As DictionaryEntry In colNetworkNodeInfo
                         winfo = de.Value
                         If winfo Is Nothing = False Then
                             If winfo.NetworkNode.ToUpper = TestNode.ToUpper Then
-                                FoundTest = False
+                                FoundTest = True
                             End If
                         End If
                     Next
                 End If
             End SyncLock
-            If FoundTest = True Then
+            If FoundTest = False Then
                 RemoveOPCSystemsService(TestNode, True)
             End If
         Next
@@ -510,6 +511,7 @@ Public Class ClassOPCControlsClientTags
     Private Sub CheckNeedsRegularRefresh()
         Dim winfo As ClassClientTagsNetworkNodeInfo
         Dim de As DictionaryEntry
+        Dim bStillWaiting As Boolean = False
         Try
             ' The class-wide flag gates the scan. It is set back to True when a node is still
             ' waiting for its sync poll, so that node is retried on a later pass.
@@ -547,6 +549,9 @@ Public Class ClassOPCControlsClientTags
                                         Else
                                             iWatchDogRate = iClientPacketRate / 100
                                         End If
+                                        If iWatchDogRate < WatchDogRate Then
+                                            iWatchDogRate = WatchDogRate
+                                        End If
 
                                         ' Resends the node's whole tag list with an empty new-tag
                                         ' list and RefreshAllTags False. Both flags are cleared
@@ -572,6 +577,7 @@ Public Class ClassOPCControlsClientTags
                                 End If
                             Else
                                 NeedsRegularRefresh = True
+                                bStillWaiting = True
                             End If
                         Else
                             ' Nodes that are not connected, or that run a version below 72, have
@@ -585,6 +591,9 @@ Public Class ClassOPCControlsClientTags
                     End If
                 End If
             Next
+            If bStillWaiting = True Then
+                NeedsRegularRefresh = True
+            End If
         Catch
         End Try
     End Sub
