@@ -420,6 +420,7 @@ Public Class FormBrowseTagParameterOPCControls
                 MessageBox.Show("Cannot Retrieve OPC Systems Service On Selected Network Node", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
+            Temp_OPCSystemsVersion = Me.m_OPCSystemsVersion
         End Try
         ' Services below version 44 have no DirectOPC support.
         If Temp_OPCSystemsVersion < 44 Then
@@ -438,6 +439,7 @@ Public Class FormBrowseTagParameterOPCControls
         Try
             Temp_OPCSystemsVersion = mOPCSystems.GetVersion
         Catch ex As Exception
+            Me.EnableTagSelection = True
             Exit Sub
         End Try
 
@@ -485,6 +487,7 @@ Public Class FormBrowseTagParameterOPCControls
 
 
         If OPCServers Is Nothing = True Then
+            Me.EnableTagSelection = True
             Exit Sub
         End If
         ' The same older error convention applies here: "Error" in element 0 and the message in
@@ -609,6 +612,7 @@ NetworkNodePreparationComplete:
                 MessageBox.Show("Cannot Retrieve OPC Systems Service On Selected Network Node", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
+            Temp_OPCSystemsVersion = Me.m_OPCSystemsVersion
         End Try
 
         Dim ParameterNames() As String
@@ -857,7 +861,7 @@ NetworkNodePreparationComplete:
 
         ' Only an unexpanded node still holds its "Empty" placeholder. Nodes that were filled
         ' earlier skip the server calls.
-        If e.Node.FirstNode.Tag = "Empty" Then
+        If e.Node.FirstNode IsNot Nothing AndAlso e.Node.FirstNode.Tag = "Empty" Then
 
             If e.Node.FirstNode.Tag = "Empty" Then
                 e.Node.Nodes.Remove(e.Node.FirstNode)
@@ -1032,10 +1036,10 @@ NetworkNodePreparationComplete:
                         MessageBox.Show(BranchesAndTags(1), "Error Returning OPC Items", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
                         ' On an item error the expanded node is collapsed and removed from the
-                        ' tree, unless its Tag is "Server", in which case only its children are
-                        ' cleared.
+                        ' tree, unless it is the OPC server node, in which case only its children
+                        ' are cleared.
                         e.Node.Collapse()
-                        If e.Node.Tag <> "Server" Then
+                        If e.Node.Tag <> "OPCServerYanwer2719KE" Then
                             Try
                                 e.Node.Remove()
                             Catch ex As Exception
@@ -1242,7 +1246,7 @@ NetworkNodePreparationComplete:
 
     Private Sub MenuItemExpandGroup_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItemExpandGroup.Click
         Me.EnableTagSelection = False
-        Me.TreeViewTags.SelectedNode.ExpandAll()
+        If Me.TreeViewTags.SelectedNode IsNot Nothing Then Me.TreeViewTags.SelectedNode.ExpandAll()
         Me.EnableTagSelection = True
 
     End Sub
