@@ -26,6 +26,7 @@ Module ModuleOPCSystems
 
 #Region "Master Object"
     Private mOPCSystems As IOPCSystems
+    Private m_OPCSystemsLock As New Object
 #End Region
 
 #Region "Write Values Queue"
@@ -696,6 +697,9 @@ Module ModuleOPCSystems
 
         For Each tempwtwearray In wtweusernamepasswordhashtable.Values
             len = tempwtwearray.Count
+            ndxevent = 0
+            ndxtimestamp = 0
+            ndxnormal = 0
             tempUserName = CurrentUserName
             tempPassword = CurrentEncryptedPassword
             Dim setusernamepassword As Boolean = False
@@ -879,10 +883,10 @@ Module ModuleOPCSystems
                                 If Not TempShortName = "" Then
                                     ClearSendTagsVariables.Add(TempShortName)
                                     ClearSendValuesVariables.Add(SendValueswithtimestamp(ix))
-                                    ' In a custom format, "/" and ":" are replaced by the current
-                                    ' culture's separators, so this text can differ between
-                                    ' machines.
-                                    ClearTimeStampsVariables.Add(SendTimeStamps(ix).ToString("MM/dd/yyyy HH:mm:ss.fff"))
+                                    ' In a custom format, "/" and ":" are replaced by the
+                                    ' culture's separators; the invariant culture keeps them as
+                                    ' written on every machine.
+                                    ClearTimeStampsVariables.Add(SendTimeStamps(ix).ToString("MM/dd/yyyy HH:mm:ss.fff", System.Globalization.CultureInfo.InvariantCulture))
                                     ValidatedTimeStamps.Add(SendTimeStamps(ix))
                                 End If
                             End If
@@ -943,7 +947,7 @@ Module ModuleOPCSystems
                                     ClearSendTagsVariables.Add(TempShortName)
                                     ClearSendValuesVariables.Add(SendValueswitheventdata(ix))
                                     ValidatedInCurrentEventClientInstanceArray.Add(SendSourceTimeStamps(ix))
-                                    ClearTimeStampsVariables.Add(SendTimeStampswitheventdata(ix).ToString("MM/dd/yyyy HH:mm:ss.fff"))
+                                    ClearTimeStampsVariables.Add(SendTimeStampswitheventdata(ix).ToString("MM/dd/yyyy HH:mm:ss.fff", System.Globalization.CultureInfo.InvariantCulture))
                                     ValidatedQualities.Add(SendQualities(ix))
                                     ValidatedDescriptions.Add(SendEventDescriptions(ix))
                                     ValidatedPriorities.Add(SendEventPriorities(ix))
@@ -1091,6 +1095,7 @@ Module ModuleOPCSystems
         Dim ClearReturnArguments As New ArrayList
         Dim incount As Integer
         Dim TempTag, TempNetworkNode, TempRevisedNetworkNode, TempShortName As String
+        SyncLock m_OPCSystemsLock
         'run through SendTags and validate they can be written
         If ndxnormal > 0 Then
             For Each TempTag In SendTags
@@ -1185,7 +1190,7 @@ Module ModuleOPCSystems
                             If Not TempShortName = "" Then
                                 ClearSendTagsVariables.Add(TempShortName)
                                 ClearSendValuesVariables.Add(SendValueswithtimestamp(ix))
-                                ClearTimeStampsVariables.Add(SendTimeStamps(ix).ToString("MM/dd/yyyy HH:mm:ss.fff"))
+                                ClearTimeStampsVariables.Add(SendTimeStamps(ix).ToString("MM/dd/yyyy HH:mm:ss.fff", System.Globalization.CultureInfo.InvariantCulture))
                                 ValidatedTimeStamps.Add(SendTimeStamps(ix))
                                 ClearReturnArguments.Add(ix)
                             End If
@@ -1260,7 +1265,7 @@ Module ModuleOPCSystems
                                 ClearSendTagsVariables.Add(TempShortName)
                                 ClearSendValuesVariables.Add(SendValueswitheventdata(ix))
                                 ValidatedInCurrentEventClientInstanceArray.Add(SendSourceTimeStamps(ix))
-                                ClearTimeStampsVariables.Add(SendTimeStampswitheventdata(ix).ToString("MM/dd/yyyy HH:mm:ss.fff"))
+                                ClearTimeStampsVariables.Add(SendTimeStampswitheventdata(ix).ToString("MM/dd/yyyy HH:mm:ss.fff", System.Globalization.CultureInfo.InvariantCulture))
                                 ValidatedQualities.Add(SendQualities(ix))
                                 ValidatedDescriptions.Add(SendEventDescriptions(ix))
                                 ValidatedPriorities.Add(SendEventPriorities(ix))
@@ -1297,6 +1302,7 @@ Module ModuleOPCSystems
             End If
 
         End If
+        End SyncLock
 
         Return ReturnValues
     End Function
@@ -1314,7 +1320,9 @@ Module ModuleOPCSystems
 
         Try
             AddClientTags()
-            WriteValues()
+            SyncLock m_OPCSystemsLock
+                WriteValues()
+            End SyncLock
             ProcessValues()
         Catch ex As Exception
             'exception meaning services timer may have been disposed
@@ -1422,6 +1430,7 @@ Module ModuleOPCSystems
     ''' </summary>
     Friend Function SetReadOPCItems(ByVal NetworkNode As String, ByVal valuesArray() As Object) As String()
         Dim valueBack(1) As String
+        SyncLock m_OPCSystemsLock
         If GetOPCSystemsService(NetworkNode) Then
             If Not m_OPCSystemsVersion >= 95 Then
                 valueBack(0) = "Error"
@@ -1440,9 +1449,11 @@ Module ModuleOPCSystems
             valueBack(1) = "OPC Systems Service is not reachable.  Service is not running or network is not available."
             Return valueBack
         End If
+        End SyncLock
     End Function
     Friend Function GetReadOPCItems(ByVal NetworkNode As String, ByVal localInstanceGUID As String) As Object()
         Dim valueBack(1) As Object
+        SyncLock m_OPCSystemsLock
         If GetOPCSystemsService(NetworkNode) Then
             If Not m_OPCSystemsVersion >= 95 Then
                 valueBack(0) = "Error"
@@ -1463,9 +1474,11 @@ Module ModuleOPCSystems
             valueBack(1) = "OPC Systems Service is not reachable.  Service is not running or network is not available."
             Return valueBack
         End If
+        End SyncLock
     End Function
     Friend Function SetWriteOPCItems(ByVal NetworkNode As String, ByVal valuesArray() As Object) As String()
         Dim valueBack(1) As String
+        SyncLock m_OPCSystemsLock
         If GetOPCSystemsService(NetworkNode) Then
             If Not m_OPCSystemsVersion >= 96 Then
                 valueBack(0) = "Error"
@@ -1484,9 +1497,11 @@ Module ModuleOPCSystems
             valueBack(1) = "OPC Systems Service is not reachable.  Service is not running or network is not available."
             Return valueBack
         End If
+        End SyncLock
     End Function
     Friend Function GetWriteOPCItems(ByVal NetworkNode As String, ByVal localInstanceGUID As String) As Object()
         Dim valueBack(1) As Object
+        SyncLock m_OPCSystemsLock
         If GetOPCSystemsService(NetworkNode) Then
             If Not m_OPCSystemsVersion >= 96 Then
                 valueBack(0) = "Error"
@@ -1505,6 +1520,7 @@ Module ModuleOPCSystems
             valueBack(1) = "OPC Systems Service is not reachable.  Service is not running or network is not available."
             Return valueBack
         End If
+        End SyncLock
     End Function
 
     ''' <summary>
@@ -1611,6 +1627,7 @@ Module ModuleOPCSystems
                 UserLogIn(uf.UsernameTextBox.Text, uf.PasswordTextBox.Text)
             End If
         End If
+        uf.Dispose()
     End Sub
 
     ''' <summary>

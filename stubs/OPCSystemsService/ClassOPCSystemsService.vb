@@ -315,11 +315,11 @@ Public Class ClassOPCSystemsService
         End SyncLock
     End Sub
 
-    ' The client formats its time stamps with this pattern in its own culture, on this machine.
+    ' The client formats its time stamps with this pattern in the invariant culture.
     Private Shared Function ParseTimeStamps(ByVal TimeStamps() As String) As Date()
         Dim dates(TimeStamps.Length - 1) As Date
         For i As Integer = 0 To TimeStamps.Length - 1
-            If Not Date.TryParseExact(TimeStamps(i), "MM/dd/yyyy HH:mm:ss.fff", CultureInfo.CurrentCulture, DateTimeStyles.None, dates(i)) Then dates(i) = Now
+            If Not Date.TryParseExact(TimeStamps(i), "MM/dd/yyyy HH:mm:ss.fff", CultureInfo.InvariantCulture, DateTimeStyles.None, dates(i)) Then dates(i) = Now
         Next
         Return dates
     End Function
