@@ -3609,12 +3609,15 @@ Public Class OPCControlsButton
                                     Catch ex As Exception
                                         Dim FormNumberError As New FormNumberErrorOPCControls
                                         FormNumberError.ShowDialog()
+                                        FormNumberError.Dispose()
                                     End Try
                                 Else
                                     Dim FormNumberError As New FormNumberErrorOPCControls
                                     FormNumberError.ShowDialog()
+                                    FormNumberError.Dispose()
                                 End If
                             End If
+                            FloatDialog.Dispose()
                         ' Convert.ToInt32 rejects "2.5" and anything above 2147483647, although
                         ' IsNumeric accepts both. Either reaches the number error form.
                         Case DataTypeTypes.KeyPadEntryInteger
@@ -3631,12 +3634,15 @@ Public Class OPCControlsButton
                                     Catch ex As Exception
                                         Dim FormNumberError As New FormNumberErrorOPCControls
                                         FormNumberError.ShowDialog()
+                                        FormNumberError.Dispose()
                                     End Try
                                 Else
                                     Dim FormNumberError As New FormNumberErrorOPCControls
                                     FormNumberError.ShowDialog()
+                                    FormNumberError.Dispose()
                                 End If
                             End If
+                            IntDialog.Dispose()
                         ' Convert.ToBoolean accepts "True" or "False" in any letter case. Only
                         ' after it throws, "1" or "-1" becomes True and "0" becomes False. "2" or
                         ' any other text shows the number error form.
@@ -3661,13 +3667,16 @@ Public Class OPCControlsButton
                                         Else
                                             Dim FormNumberError As New FormNumberErrorOPCControls
                                             FormNumberError.ShowDialog()
+                                            FormNumberError.Dispose()
                                         End If
                                     Catch e1 As Exception
                                         Dim FormNumberError As New FormNumberErrorOPCControls
                                         FormNumberError.ShowDialog()
+                                        FormNumberError.Dispose()
                                     End Try
                                 End Try
                             End If
+                            DiscreteDialog.Dispose()
                         ' Text is written as entered, empty included.
                         Case DataTypeTypes.KeyPadEntryText
                             Dim TempSetStringValue As String
@@ -3681,8 +3690,10 @@ Public Class OPCControlsButton
                                 Catch ex As Exception
                                     Dim FormNumberError As New FormNumberErrorOPCControls
                                     FormNumberError.ShowDialog()
+                                    FormNumberError.Dispose()
                                 End Try
                             End If
+                            TextDialog.Dispose()
                         ' Same rules as KeyPadEntryFloat, using the smaller entry form.
                         Case DataTypeTypes.KeyPadEntrySmallFloat
                             Dim TempSetFloatValue As Double
@@ -3697,12 +3708,15 @@ Public Class OPCControlsButton
                                     Catch ex As Exception
                                         Dim FormNumberError As New FormNumberErrorOPCControls
                                         FormNumberError.ShowDialog()
+                                        FormNumberError.Dispose()
                                     End Try
                                 Else
                                     Dim FormNumberError As New FormNumberErrorOPCControls
                                     FormNumberError.ShowDialog()
+                                    FormNumberError.Dispose()
                                 End If
                             End If
+                            FloatDialog.Dispose()
                         ' Same rules as KeyPadEntryInteger, using the smaller entry form.
                         Case DataTypeTypes.KeyPadEntrySmallInteger
                             Dim TempSetIntegerValue As Int32
@@ -3718,12 +3732,15 @@ Public Class OPCControlsButton
                                     Catch ex As Exception
                                         Dim FormNumberError As New FormNumberErrorOPCControls
                                         FormNumberError.ShowDialog()
+                                        FormNumberError.Dispose()
                                     End Try
                                 Else
                                     Dim FormNumberError As New FormNumberErrorOPCControls
                                     FormNumberError.ShowDialog()
+                                    FormNumberError.Dispose()
                                 End If
                             End If
+                            IntDialog.Dispose()
                         ' Same rules as KeyPadEntryDiscrete, using the smaller entry form.
                         Case DataTypeTypes.KeyPadEntrySmallDiscrete
                             Dim TempSetDiscreteValue As Boolean
@@ -3746,13 +3763,16 @@ Public Class OPCControlsButton
                                         Else
                                             Dim FormNumberError As New FormNumberErrorOPCControls
                                             FormNumberError.ShowDialog()
+                                            FormNumberError.Dispose()
                                         End If
                                     Catch e2 As Exception
                                         Dim FormNumberError As New FormNumberErrorOPCControls
                                         FormNumberError.ShowDialog()
+                                        FormNumberError.Dispose()
                                     End Try
                                 End Try
                             End If
+                            DiscreteDialog.Dispose()
                         Case DataTypeTypes.KeyPadEntrySmallText
                             Dim TempSetStringValue As String
                             Dim TextDialog As New FormDataEntrySmall
@@ -3765,8 +3785,10 @@ Public Class OPCControlsButton
                                 Catch ex As Exception
                                     Dim FormNumberError As New FormNumberErrorOPCControls
                                     FormNumberError.ShowDialog()
+                                    FormNumberError.Dispose()
                                 End Try
                             End If
+                            TextDialog.Dispose()
                         ' The keyboard forms return free text, written as entered.
                         Case DataTypeTypes.KeyBoardTextSmall
                             Dim SmallKeyBoardDialog As New FormKeyboard
@@ -3778,8 +3800,10 @@ Public Class OPCControlsButton
                                 Catch ex As Exception
                                     Dim FormNumberError As New FormNumberErrorOPCControls
                                     FormNumberError.ShowDialog()
+                                    FormNumberError.Dispose()
                                 End Try
                             End If
+                            SmallKeyBoardDialog.Dispose()
                         Case DataTypeTypes.KeyBoardTextMedium
                             Dim MediumKeyBoardDialog As New FormKeyboardMedium
                             MediumKeyBoardDialog.ShowDialog()
@@ -3790,8 +3814,10 @@ Public Class OPCControlsButton
                                 Catch ex As Exception
                                     Dim FormNumberError As New FormNumberErrorOPCControls
                                     FormNumberError.ShowDialog()
+                                    FormNumberError.Dispose()
                                 End Try
                             End If
+                            MediumKeyBoardDialog.Dispose()
                         Case DataTypeTypes.FloatNumber
                             SetFloatValue = m_SetValueFloatValue
                             PerformSetFloatValue = True
@@ -3806,6 +3832,7 @@ Public Class OPCControlsButton
                                 SetFloatValue = m_SetValueFloatValue
                                 PerformSetFloatValue = True
                             End If
+                            FloatConfirmDialog.Dispose()
                         ' The yes/no modes show no value. An OK result from the dialog is taken as
                         ' Yes.
                         Case DataTypeTypes.FloatNumberYesNo
@@ -3815,6 +3842,7 @@ Public Class OPCControlsButton
                                 SetFloatValue = m_SetValueFloatValue
                                 PerformSetFloatValue = True
                             End If
+                            FloatYesNoDialog.Dispose()
                         Case DataTypeTypes.IntegerNumber
                             SetIntegerValue = m_SetValueIntegerValue
                             PerformSetIntegerValue = True
@@ -3827,6 +3855,7 @@ Public Class OPCControlsButton
                                 SetIntegerValue = m_SetValueIntegerValue
                                 PerformSetIntegerValue = True
                             End If
+                            IntegerConfirmDialog.Dispose()
                         Case DataTypeTypes.IntegerNumberYesNo
                             Dim IntegerYesNoDialog As New FormYesNo
                             IntegerYesNoDialog.ShowDialog()
@@ -3834,6 +3863,7 @@ Public Class OPCControlsButton
                                 SetIntegerValue = m_SetValueIntegerValue
                                 PerformSetIntegerValue = True
                             End If
+                            IntegerYesNoDialog.Dispose()
                         Case DataTypeTypes.LogicalDiscrete
                             'Discrete type selected is As reguired by control
                             Select Case m_SetValueBooleanValue
@@ -3851,6 +3881,7 @@ Public Class OPCControlsButton
                                         SetDiscreteValue = False
                                         PerformSetDiscreteValue = True
                                     End If
+                                    FalseConfirmDialog.Dispose()
                                 Case SetDiscreteTypes.SetToFalseYesNo
                                     Dim FalseYesNoDialog As New FormYesNo
                                     FalseYesNoDialog.ShowDialog()
@@ -3858,6 +3889,7 @@ Public Class OPCControlsButton
                                         SetDiscreteValue = False
                                         PerformSetDiscreteValue = True
                                     End If
+                                    FalseYesNoDialog.Dispose()
                                 Case SetDiscreteTypes.SetToTrue
                                     SetDiscreteValue = True
                                     PerformSetDiscreteValue = True
@@ -3870,6 +3902,7 @@ Public Class OPCControlsButton
                                         SetDiscreteValue = True
                                         PerformSetDiscreteValue = True
                                     End If
+                                    TrueConfirmDialog.Dispose()
                                 Case SetDiscreteTypes.SetToTrueYesNo
                                     Dim TrueYesNoDialog As New FormYesNo
                                     TrueYesNoDialog.ShowDialog()
@@ -3877,6 +3910,7 @@ Public Class OPCControlsButton
                                         SetDiscreteValue = True
                                         PerformSetDiscreteValue = True
                                     End If
+                                    TrueYesNoDialog.Dispose()
                                 ' Toggles using the last update of the set-value path. CType
                                 ' follows VB rules: a non-zero number or "True" reads as True, so
                                 ' False is written, and 0 or "False" leads to True. A value that
@@ -3925,23 +3959,29 @@ Public Class OPCControlsButton
                                         Else
                                             'User Pressed No
                                         End If
+                                        YesNoDialogConfirm.Dispose()
                                     Else
                                         'Last Value has Bad Quality, Do Nothing
                                     End If
                                 Case SetDiscreteTypes.ToggleValueYesNo
-                                    Dim YesNoDialogYesNo As New FormYesNo
-                                    YesNoDialogYesNo.ShowDialog()
-                                    If YesNoDialogYesNo.DialogResult = DialogResult.OK Then
-                                        'User Pressed Yes
-                                        If CType(m_LastSetValue, Boolean) Then
-                                            SetDiscreteValue = False
-                                            PerformSetDiscreteValue = True
+                                    If m_LastSetValueQuality Then
+                                        Dim YesNoDialogYesNo As New FormYesNo
+                                        YesNoDialogYesNo.ShowDialog()
+                                        If YesNoDialogYesNo.DialogResult = DialogResult.OK Then
+                                            'User Pressed Yes
+                                            If CType(m_LastSetValue, Boolean) Then
+                                                SetDiscreteValue = False
+                                                PerformSetDiscreteValue = True
+                                            Else
+                                                SetDiscreteValue = True
+                                                PerformSetDiscreteValue = True
+                                            End If
                                         Else
-                                            SetDiscreteValue = True
-                                            PerformSetDiscreteValue = True
+                                            'User Pressed No
                                         End If
+                                        YesNoDialogYesNo.Dispose()
                                     Else
-                                        'User Pressed No
+                                        'Last Value has Bad Quality, Do Nothing
                                     End If
                                 ' WhileDown modes write only on MouseDown and MouseUp, so a click
                                 ' adds no write of its own.
@@ -3964,6 +4004,7 @@ Public Class OPCControlsButton
                                 SetStringValue = m_SetValueStringValue
                                 PerformSetStringValue = True
                             End If
+                            StringConfirmDialog.Dispose()
                         Case DataTypeTypes.TextStringYesNo
                             Dim StringYesNoDialog As New FormYesNo
                             StringYesNoDialog.ShowDialog()
@@ -3971,6 +4012,7 @@ Public Class OPCControlsButton
                                 SetStringValue = m_SetValueStringValue
                                 PerformSetStringValue = True
                             End If
+                            StringYesNoDialog.Dispose()
                     End Select
                     ' Dim x(0) holds one element. The path, value and event arrays are parallel,
                     ' with index 0 for this single write.
