@@ -4817,8 +4817,8 @@ Public Property SetValueOperatorEventGroup() As String
                     Case UpdateDataTypes.ULongInteger
                         ' Under VB's default overflow checks some indexes cannot convert.
                         ' Examples: -1 (no selection) into UInt64, UInt32, UInt16 or Byte, or an
-                        ' index above 127 into SByte. The conversion throws, the empty Catch
-                        ' swallows it, and nothing is written.
+                        ' index above 127 into SByte. The conversion throws, the Catch reports
+                        ' it to the operator, and nothing is written.
                         Dim ulValue As UInt64 = SelectedIndex
                         oValue = ulValue
                         bSetValue = True
@@ -4899,6 +4899,8 @@ Public Property SetValueOperatorEventGroup() As String
                 End If
 
             Catch ex As Exception
+
+                System.Windows.Forms.MessageBox.Show("The selection could not be written to " & sTagPath & "." & vbCrLf & ex.Message, "Write Failed", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Warning)
 
             End Try
 
