@@ -76,6 +76,7 @@ Public Class OPCControlsData
             If Not (components Is Nothing) Then
                 components.Dispose()
             End If
+            ProcessValuesTimer.Dispose()
             ' Only registrations that were actually made are removed. m_InRuntime is set by AddTag
             ' or AddTags.
             If m_InRuntime Then
@@ -242,8 +243,8 @@ Public Class OPCControlsData
         Dim TagArray(Tags.GetLength(0) - 1) As String
         Tags.CopyTo(TagArray, 0)
         Dim Tag As String
-        SyncLock (m_Tags.SyncRoot)
-            SyncLock (m_ReceivedTags.SyncRoot)
+        SyncLock (m_ReceivedTags.SyncRoot)
+            SyncLock (m_Tags.SyncRoot)
                 For Each Tag In TagArray
                     If m_ReceivedTags.Contains(Tag) Then
                         m_ReceivedTags.Remove(Tag)
