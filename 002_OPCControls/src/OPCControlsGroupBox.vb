@@ -1382,8 +1382,9 @@ Public Class OPCControlsGroupBox
         Dim NewGuid As Guid
 
         Dim buffer(15) As Byte
-        Dim csprng As New System.Security.Cryptography.RNGCryptoServiceProvider
-        csprng.GetBytes(buffer)
+        Using csprng As New System.Security.Cryptography.RNGCryptoServiceProvider
+            csprng.GetBytes(buffer)
+        End Using
         NewGuid = New Guid(buffer)
 
         m_InstanceGUID = NewGuid.ToString
