@@ -2248,13 +2248,13 @@ DefaultValue(True)> _
                 Select Case m_LastValueDataType
                     Case UpdateDataTypes.DoubleFloat
                         Dim ValueDoubleFloat As Double
-                        ValueDoubleFloat = Me.Value
+                        ValueDoubleFloat = e.NewValue
                         Value(0) = ValueDoubleFloat
                         AttemptWrite = True
 
                     Case UpdateDataTypes.IntegerNumber
                         Dim ValueIntegerNumber As Integer
-                        ValueIntegerNumber = Me.Value
+                        ValueIntegerNumber = e.NewValue
                         Value(0) = ValueIntegerNumber
                         AttemptWrite = True
 
@@ -2262,7 +2262,7 @@ DefaultValue(True)> _
                         Dim ValueLogicalDiscrete As Boolean
                         ' Any position above 0 writes True. With a range of 0 to 100, positions 1
                         ' and 100 both write True, and only 0 or below writes False.
-                        If Me.Value > 0 Then
+                        If e.NewValue > 0 Then
                             ValueLogicalDiscrete = True
                             Value(0) = ValueLogicalDiscrete
                             AttemptWrite = True
@@ -2275,19 +2275,19 @@ DefaultValue(True)> _
                     Case UpdateDataTypes.TextString
                         Dim ValueTextString As String
                         ' The position is written as its decimal text, so position 42 writes "42".
-                        ValueTextString = Me.Value.ToString
+                        ValueTextString = e.NewValue.ToString
                         Value(0) = ValueTextString
                         AttemptWrite = True
 
                     Case UpdateDataTypes.LongInteger
                         Dim ValueLongInteger As Long
-                        ValueLongInteger = Me.Value
+                        ValueLongInteger = e.NewValue
                         Value(0) = ValueLongInteger
                         AttemptWrite = True
 
                     Case UpdateDataTypes.ULongInteger
                         Dim ValueULongInteger As ULong
-                        ValueULongInteger = Me.Value
+                        ValueULongInteger = e.NewValue
                         Value(0) = ValueULongInteger
                         AttemptWrite = True
 
@@ -2295,26 +2295,26 @@ DefaultValue(True)> _
                         Dim ValueUIntegerNumber As UInteger
                         ' This is an implicit narrowing conversion. A negative position throws
                         ' OverflowException, the Catch swallows it, and nothing is written.
-                        ValueUIntegerNumber = Me.Value
+                        ValueUIntegerNumber = e.NewValue
                         Value(0) = ValueUIntegerNumber
                         AttemptWrite = True
 
                     Case UpdateDataTypes.ShortInteger
                         Dim ValueShortInteger As Short
-                        ValueShortInteger = Me.Value
+                        ValueShortInteger = e.NewValue
                         Value(0) = ValueShortInteger
                         AttemptWrite = True
 
                     Case UpdateDataTypes.UShortInteger
                         Dim ValueUShortInteger As UShort
-                        ValueUShortInteger = Me.Value
+                        ValueUShortInteger = e.NewValue
                         Value(0) = ValueUShortInteger
                         AttemptWrite = True
 
                     Case UpdateDataTypes.SByteInteger
                         Dim ValueSByteInteger As SByte
                         ' Positions outside -128..127 overflow SByte, so nothing is written.
-                        ValueSByteInteger = Me.Value
+                        ValueSByteInteger = e.NewValue
                         Value(0) = ValueSByteInteger
                         AttemptWrite = True
 
@@ -2322,13 +2322,13 @@ DefaultValue(True)> _
                         Dim ValueByteInteger As Byte
                         ' Positions outside 0..255 overflow Byte, so nothing is written. For
                         ' example, 300 writes nothing.
-                        ValueByteInteger = Me.Value
+                        ValueByteInteger = e.NewValue
                         Value(0) = ValueByteInteger
                         AttemptWrite = True
 
                     Case UpdateDataTypes.SingleFloat
                         Dim ValueSingleFloat As Single
-                        ValueSingleFloat = Me.Value
+                        ValueSingleFloat = e.NewValue
                         Value(0) = ValueSingleFloat
                         AttemptWrite = True
 
@@ -2336,7 +2336,7 @@ DefaultValue(True)> _
                     ' goes out as a Double.
                     Case Else
                         Dim Value3 As Double
-                        Value3 = Me.Value
+                        Value3 = e.NewValue
                         Value(0) = Value3
                         AttemptWrite = True
 
