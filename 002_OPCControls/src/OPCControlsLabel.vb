@@ -1465,8 +1465,9 @@ Public Property BackColorOPCSystemsFalse() As Color
         Dim g As Guid
         Dim bytes(15) As Byte
 
-        Dim generator As New System.Security.Cryptography.RNGCryptoServiceProvider
-        generator.GetBytes(bytes)
+        Using generator As New System.Security.Cryptography.RNGCryptoServiceProvider
+            generator.GetBytes(bytes)
+        End Using
         g = New Guid(bytes)
         ' Stored in the default format of 32 hex digits with four hyphens.
         m_InstanceGUID = g.ToString
