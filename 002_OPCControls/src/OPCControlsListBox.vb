@@ -3550,6 +3550,9 @@ ByVal TimeStamp As System.DateTime)
                             LastValueInteger = 0
                         End If
                         MyBase.SelectedIndex = LastValueInteger
+                    Else
+                        LastValueInteger = Convert.ToInt32(m_LastIndexValue)
+                        MyBase.SelectedIndex = LastValueInteger
                     End If
 
                 Catch ex As Exception
