@@ -810,8 +810,9 @@ Partial Public Class OPCControlsPanel
     Private Sub CreateNewGUID()
         Dim bytGUID(15) As Byte
         Dim guidObject As System.Guid
-        Dim guidGenerator As New System.Security.Cryptography.RNGCryptoServiceProvider
-        guidGenerator.GetBytes(bytGUID)
+        Using guidGenerator As New System.Security.Cryptography.RNGCryptoServiceProvider
+            guidGenerator.GetBytes(bytGUID)
+        End Using
         guidObject = New System.Guid(bytGUID)
         m_InstanceGUID = guidObject.ToString
     End Sub
