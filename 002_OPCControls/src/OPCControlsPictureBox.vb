@@ -1349,9 +1349,9 @@ Imports System.Security.Cryptography
     Private Sub CreateNewGUID()
         Dim MyGUID As Guid
         Dim GuidBytes(15) As Byte
-        Dim rng As RNGCryptoServiceProvider = New RNGCryptoServiceProvider()
-
-        rng.GetBytes(GuidBytes)
+        Using rng As RNGCryptoServiceProvider = New RNGCryptoServiceProvider()
+            rng.GetBytes(GuidBytes)
+        End Using
         ' Guid(Byte()) requires exactly 16 bytes, which matches GuidBytes(15).
         MyGUID = New Guid(GuidBytes)
         ' ToString gives the 36-character hyphenated form used as the key.
