@@ -27,18 +27,19 @@ Public Class OPCControlsTagMessageEditor
 
         ' create an instance of the UI editor, passing
         ' the current value of the property as a starting point
-        Dim dlg As New FormTagMessages()
-        dlg.TagMessages = CType(value, ClassScrollingTextTag())
+        Using dlg As New FormTagMessages()
+            dlg.TagMessages = CType(value, ClassScrollingTextTag())
 
-        ' display our dialog
-        Dim newValue As Object
-        If editorService.ShowDialog(dlg) = DialogResult.OK Then
-            newValue = dlg.TagMessages
-        Else
-            Return value
-        End If
+            ' display our dialog
+            Dim newValue As Object
+            If editorService.ShowDialog(dlg) = DialogResult.OK Then
+                newValue = dlg.TagMessages
+            Else
+                Return value
+            End If
 
-        Return newValue
+            Return newValue
+        End Using
     End Function
 
 End Class
