@@ -219,13 +219,17 @@ Public Class OPCControlsTagPathEditor
             End Try
         End If
 
-        Dim result As DialogResult = editorService.ShowDialog(form)
-        If (result = DialogResult.OK) Then
-            ' The form's final tag box, not the tag box filled above, supplies the result.
-            Return form.TextBoxFinalTag.Text
-        Else
-            Return RetValNoData
-        End If
+        Try
+            Dim result As DialogResult = editorService.ShowDialog(form)
+            If (result = DialogResult.OK) Then
+                ' The form's final tag box, not the tag box filled above, supplies the result.
+                Return form.TextBoxFinalTag.Text
+            Else
+                Return RetValNoData
+            End If
+        Finally
+            form.Dispose()
+        End Try
 
     End Function
 End Class
