@@ -3127,9 +3127,9 @@ Imports OPCSystemsInterface
             If m_TextTagPath <> "" Then
                 WriteTagPath = m_TextTagPath
                 Try
-                    ' Conversion exceptions inside this Select reach the empty outer catch, so
-                    ' nothing is written and no message appears. Examples are "2.5" for an integer
-                    ' tag or 300 for a Byte. Only the range check below shows messages.
+                    ' Conversion exceptions inside this Select reach the outer catch, so nothing
+                    ' is written and an error message appears. Examples are "2.5" for an integer
+                    ' tag or 300 for a Byte. The range check below shows its own messages.
                     Select Case m_LastTextDataType
                         Case UpdateDataTypes.DoubleFloat
                             Dim ValueDouble As Double
@@ -3435,6 +3435,7 @@ Imports OPCSystemsInterface
                         End If
                     End If
                 Catch ex As Exception
+                    MessageBox.Show(ex.Message, "Error Writing Value", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
             End If
         End If
@@ -3468,12 +3469,15 @@ Imports OPCSystemsInterface
                                 Catch ex As Exception
                                     Dim Form2 As New FormNumberErrorOPCControls
                                     Form2.ShowDialog()
+                                    Form2.Dispose()
                                 End Try
                             Else
                                 Dim Form2 As New FormNumberErrorOPCControls
                                 Form2.ShowDialog()
+                                Form2.Dispose()
                             End If
                         End If
+                        Form.Dispose()
                     Case KeyPadTypes.KeyPadEntryInteger
                         Dim ValueInteger As Integer
                         Dim Form As New FormDataEntryOPCControls
@@ -3493,12 +3497,15 @@ Imports OPCSystemsInterface
                                 Catch ex As Exception
                                     Dim Form2 As New FormNumberErrorOPCControls
                                     Form2.ShowDialog()
+                                    Form2.Dispose()
                                 End Try
                             Else
                                 Dim Form2 As New FormNumberErrorOPCControls
                                 Form2.ShowDialog()
+                                Form2.Dispose()
                             End If
                         End If
+                        Form.Dispose()
                     Case KeyPadTypes.KeyPadEntryDiscrete
                         Dim ValueLogical As Boolean
                         Dim Form As New FormDataEntryOPCControls
@@ -3523,13 +3530,16 @@ Imports OPCSystemsInterface
                                     Else
                                         Dim Form2 As New FormNumberErrorOPCControls
                                         Form2.ShowDialog()
+                                        Form2.Dispose()
                                     End If
                                 Catch ex2 As Exception
                                     Dim Form2 As New FormNumberErrorOPCControls
                                     Form2.ShowDialog()
+                                    Form2.Dispose()
                                 End Try
                             End Try
                         End If
+                        Form.Dispose()
                     Case KeyPadTypes.KeyPadEntryText
                         Dim ValueString As String
                         Dim Form As New FormDataEntryOPCControls
@@ -3544,8 +3554,10 @@ Imports OPCSystemsInterface
                             Catch ex As Exception
                                 Dim Form2 As New FormNumberErrorOPCControls
                                 Form2.ShowDialog()
+                                Form2.Dispose()
                             End Try
                         End If
+                        Form.Dispose()
                     Case KeyPadTypes.KeyPadEntrySmallFloat
                         Dim ValueDouble As Double
                         Dim Form As New FormDataEntrySmall
@@ -3559,12 +3571,15 @@ Imports OPCSystemsInterface
                                 Catch ex As Exception
                                     Dim Form2 As New FormNumberErrorOPCControls
                                     Form2.ShowDialog()
+                                    Form2.Dispose()
                                 End Try
                             Else
                                 Dim Form2 As New FormNumberErrorOPCControls
                                 Form2.ShowDialog()
+                                Form2.Dispose()
                             End If
                         End If
+                        Form.Dispose()
                     Case KeyPadTypes.KeyPadEntrySmallInteger
                         Dim ValueInteger As Integer
                         Dim Form As New FormDataEntrySmall
@@ -3579,12 +3594,15 @@ Imports OPCSystemsInterface
                                 Catch ex As Exception
                                     Dim Form2 As New FormNumberErrorOPCControls
                                     Form2.ShowDialog()
+                                    Form2.Dispose()
                                 End Try
                             Else
                                 Dim Form2 As New FormNumberErrorOPCControls
                                 Form2.ShowDialog()
+                                Form2.Dispose()
                             End If
                         End If
+                        Form.Dispose()
                     Case KeyPadTypes.KeyPadEntrySmallDiscrete
                         Dim ValueLogical As Boolean
                         Dim Form As New FormDataEntrySmall
@@ -3606,13 +3624,16 @@ Imports OPCSystemsInterface
                                     Else
                                         Dim Form2 As New FormNumberErrorOPCControls
                                         Form2.ShowDialog()
+                                        Form2.Dispose()
                                     End If
                                 Catch ex2 As Exception
                                     Dim Form2 As New FormNumberErrorOPCControls
                                     Form2.ShowDialog()
+                                    Form2.Dispose()
                                 End Try
                             End Try
                         End If
+                        Form.Dispose()
                     Case KeyPadTypes.KeyPadEntrySmallText
                         Dim ValueString As String
                         Dim Form As New FormDataEntrySmall
@@ -3625,8 +3646,10 @@ Imports OPCSystemsInterface
                             Catch ex As Exception
                                 Dim Form2 As New FormNumberErrorOPCControls
                                 Form2.ShowDialog()
+                                Form2.Dispose()
                             End Try
                         End If
+                        Form.Dispose()
                     Case KeyPadTypes.KeyBoardTextSmall
                         Dim ValueString As String
                         Dim Form As New FormKeyboard
@@ -3640,8 +3663,10 @@ Imports OPCSystemsInterface
                             Catch ex As Exception
                                 Dim Form2 As New FormNumberErrorOPCControls
                                 Form2.ShowDialog()
+                                Form2.Dispose()
                             End Try
                         End If
+                        Form.Dispose()
                     Case KeyPadTypes.KeyBoardTextMedium
                         Dim ValueString As String
                         Dim Form As New FormKeyboardMedium
@@ -3654,8 +3679,10 @@ Imports OPCSystemsInterface
                             Catch ex As Exception
                                 Dim Form2 As New FormNumberErrorOPCControls
                                 Form2.ShowDialog()
+                                Form2.Dispose()
                             End Try
                         End If
+                        Form.Dispose()
                 End Select
                 Try
                     ' A value that fails the range check shows a message box, and nothing is
