@@ -1908,7 +1908,7 @@ Public Property TextShowTimeStampFormat() As String
     End Enum
 
     ''' <summary>
-    ''' Runs when the operator scrolls, and writes Me.Value back to ValueOPCSystems_Tag. Nothing is
+    ''' Runs when the operator scrolls, and writes the new position to ValueOPCSystems_Tag. Nothing is
     ''' written while m_EnableSetValue is False. That lasts from a change of ValueOPCSystems_Tag
     ''' until the first update for the new path has passed through SetFinalValues. Any exception
     ''' inside is swallowed, whether from a narrowing conversion or from the write itself. The
@@ -1944,17 +1944,17 @@ Public Property TextShowTimeStampFormat() As String
                 ' earlier type stays in use.
                 Select Case m_LastValueDataType
                     Case UpdateDataTypes.DoubleFloat
-                        ValueDouble = Me.Value()
+                        ValueDouble = e.NewValue
                         ValueObject = ValueDouble
                         ValueWritten = True
                     Case UpdateDataTypes.IntegerNumber
-                        ValueInteger = Me.Value()
+                        ValueInteger = e.NewValue
                         ValueObject = ValueInteger
                         ValueWritten = True
                     Case UpdateDataTypes.LogicalDiscrete
                         ' Any positive position writes True. Zero and negative positions write
                         ' False, so a range of -10..10 gives False for the whole lower half.
-                        If Me.Value() > 0 Then
+                        If e.NewValue > 0 Then
                             ValueBoolean = True
                             ValueObject = ValueBoolean
                             ValueWritten = True
@@ -1966,47 +1966,47 @@ Public Property TextShowTimeStampFormat() As String
                     Case UpdateDataTypes.TextString
                         ' A text tag receives the position as plain decimal text, for example
                         ' "37". No format string is applied on the way back.
-                        ValueString = Me.Value.ToString
+                        ValueString = e.NewValue.ToString
                         ValueObject = ValueString
                         ValueWritten = True
                     Case UpdateDataTypes.LongInteger
-                        ValueLong = Me.Value()
+                        ValueLong = e.NewValue
                         ValueObject = ValueLong
                         ValueWritten = True
                     Case UpdateDataTypes.ULongInteger
-                        ValueULong = CULng(Me.Value())
+                        ValueULong = CULng(e.NewValue)
                         ValueObject = ValueULong
                         ValueWritten = True
                     Case UpdateDataTypes.UIntegerNumber
-                        ValueUInteger = CUInt(Me.Value())
+                        ValueUInteger = CUInt(e.NewValue)
                         ValueObject = ValueUInteger
                         ValueWritten = True
                     Case UpdateDataTypes.ShortInteger
-                        ValueShort = CShort(Me.Value())
+                        ValueShort = CShort(e.NewValue)
                         ValueObject = ValueShort
                         ValueWritten = True
                     Case UpdateDataTypes.UShortInteger
-                        ValueUShort = CUShort(Me.Value())
+                        ValueUShort = CUShort(e.NewValue)
                         ValueObject = ValueUShort
                         ValueWritten = True
                     Case UpdateDataTypes.SByteInteger
                         ' CSByte, CByte, CShort, CUShort, CUInt and CULng throw OverflowException
-                        ' when Me.Value does not fit the target type. For example, 200 does not
+                        ' when the position does not fit the target type. For example, 200 does not
                         ' fit an SByte and -1 does not fit a Byte or any unsigned type. The Catch
                         ' below then drops the write without any message.
-                        ValueSByte = CSByte(Me.Value())
+                        ValueSByte = CSByte(e.NewValue)
                         ValueObject = ValueSByte
                         ValueWritten = True
                     Case UpdateDataTypes.ByteInteger
-                        ValueByte = CByte(Me.Value())
+                        ValueByte = CByte(e.NewValue)
                         ValueObject = ValueByte
                         ValueWritten = True
                     Case UpdateDataTypes.SingleFloat
-                        ValueSingle = Me.Value()
+                        ValueSingle = e.NewValue
                         ValueObject = ValueSingle
                         ValueWritten = True
                     Case Else
-                        ValueDouble = Me.Value()
+                        ValueDouble = e.NewValue
                         ValueObject = ValueDouble
                         ValueWritten = True
                 End Select
