@@ -4689,9 +4689,8 @@ Public Property SetValueOperatorEventGroup() As String
 
             ' Re-applies the last value received while the control was focused. m_LastIndexQuality
             ' True implies m_LastIndexValue is not Nothing, because SetFinalValues treats Nothing
-            ' as bad quality. Only Double, Integer, Boolean and String are converted here. A
-            ' held-back value of any other type leaves the operator's selection until the next
-            ' update.
+            ' as bad quality. Double, Integer, Boolean and String have their own rules here; any
+            ' other type is converted to an index with Convert.ToInt32.
             If m_LastIndexQuality = True Then
 
                 Try
@@ -4731,6 +4730,9 @@ Public Property SetValueOperatorEventGroup() As String
                         Else
                             ComboboxIndex = 0
                         End If
+                        SelectedIndex = ComboboxIndex
+                    Else
+                        ComboboxIndex = Convert.ToInt32(m_LastIndexValue)
                         SelectedIndex = ComboboxIndex
                     End If
 
