@@ -3626,8 +3626,8 @@ ByVal TimeStamp As System.DateTime)
 
                     Case UpdateDataTypes.ULongInteger
                         Dim SetULongInteger As ULong
-                        ' Converting -1 to ULong throws OverflowException. The empty Catch below
-                        ' means nothing is written and nothing is reported. The same holds for the
+                        ' Converting -1 to ULong throws OverflowException. The Catch below reports
+                        ' it to the operator, and nothing is written. The same holds for the
                         ' UInteger, UShort and Byte cases, and for SByte above 127.
                         SetULongInteger = MyBase.SelectedIndex
                         SetValueValue = SetULongInteger
@@ -3707,6 +3707,7 @@ ByVal TimeStamp As System.DateTime)
                 End If
 
             Catch ex As Exception
+                System.Windows.Forms.MessageBox.Show("The selection could not be written to " & SetValueTagPath & "." & vbCrLf & ex.Message, "Write Failed", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Warning)
             End Try
         End If
     End Sub
