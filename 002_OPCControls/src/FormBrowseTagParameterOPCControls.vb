@@ -1435,19 +1435,20 @@ NetworkNodePreparationComplete:
             Exit Sub
         End If
 
-        Dim lg As New LoginFormUser
-        If lg.ShowDialog = Windows.Forms.DialogResult.OK Then
+        Using lg As New LoginFormUser
+            If lg.ShowDialog = Windows.Forms.DialogResult.OK Then
 
 
-            ' An empty user name is rejected before any log-in attempt.
-            If lg.UsernameTextBox.Text = "" Then
-                MessageBox.Show("Invalid User Name", "Cannot Log In to Configure Application", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Exit Sub
+                ' An empty user name is rejected before any log-in attempt.
+                If lg.UsernameTextBox.Text = "" Then
+                    MessageBox.Show("Invalid User Name", "Cannot Log In to Configure Application", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Exit Sub
+                End If
+                UserLogIn(lg.UsernameTextBox.Text, lg.PasswordTextBox.Text)
+
+
             End If
-            UserLogIn(lg.UsernameTextBox.Text, lg.PasswordTextBox.Text)
-
-
-        End If
+        End Using
 
         ' The refresh is forced whether the dialog was accepted or cancelled.
         Me.UpdateCurrentUser(True)

@@ -80,22 +80,23 @@ Public Class OPCControlsLogin
 
     <Description("The ShowUserLogIn method displays a Log In dialog for security access log in")> _
     Sub ShowUserLogIn()
-        Dim LoginDialog As New LoginFormUser
         Dim Results As String
 
-        If LoginDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-            ' Rejecting a blank name here stops the dialog from logging off the current user
-            ' through LogIn.
-            If LoginDialog.UsernameTextBox.Text = "" Then
-                MessageBox.Show("Invalid User Name", "Cannot Log In", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Exit Sub
-            End If
+        Using LoginDialog As New LoginFormUser
+            If LoginDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                ' Rejecting a blank name here stops the dialog from logging off the current user
+                ' through LogIn.
+                If LoginDialog.UsernameTextBox.Text = "" Then
+                    MessageBox.Show("Invalid User Name", "Cannot Log In", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Exit Sub
+                End If
 
-            Results = LogIn(LoginDialog.UsernameTextBox.Text, LoginDialog.PasswordTextBox.Text)
-            If Not Results = "Success" Then
-                MessageBox.Show(Results, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Results = LogIn(LoginDialog.UsernameTextBox.Text, LoginDialog.PasswordTextBox.Text)
+                If Not Results = "Success" Then
+                    MessageBox.Show(Results, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End If
             End If
-        End If
+        End Using
     End Sub
 
     <Description("The CurrentUser function returns the current user that is logged in to the application.")> _

@@ -3340,11 +3340,12 @@ SkipEnabledEval:
     ''' dialog returns OK.
     ''' </summary>
     Private Sub OPCControlsScrollingText_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.DoubleClick
-        Dim tmpTM As New FormTagMessages
-        tmpTM.TagMessages = m_TagMessages
-        If tmpTM.ShowDialog() = DialogResult.OK Then
-            Text_TagMessages = tmpTM.TagMessages
-        End If
+        Using tmpTM As New FormTagMessages
+            tmpTM.TagMessages = m_TagMessages
+            If tmpTM.ShowDialog() = DialogResult.OK Then
+                Text_TagMessages = tmpTM.TagMessages
+            End If
+        End Using
     End Sub
 
 #End Region
