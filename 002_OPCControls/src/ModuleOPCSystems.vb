@@ -204,6 +204,7 @@ Module ModuleOPCSystems
             Dim bytes As Byte() = New Byte(15) {}
             Dim rng As New System.Security.Cryptography.RNGCryptoServiceProvider
             rng.GetBytes(bytes)
+            rng.Dispose()
             g = New Guid(bytes)
             InstanceGUID = g.ToString
         End If

@@ -1576,6 +1576,7 @@ Public Class OPCControlsButton
         Dim guid As System.Guid
         rng = New RNGCryptoServiceProvider()
         rng.GetBytes(bytes)
+        rng.Dispose()
         guid = New Guid(bytes)
         m_InstanceGUID = guid.ToString
     End Sub

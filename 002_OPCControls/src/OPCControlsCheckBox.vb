@@ -1683,6 +1683,7 @@ Imports OPCSystemsInterface.ModuleOPCSystems
         Dim Bytes(15) As Byte
         Dim RNG As New RNGCryptoServiceProvider()
         RNG.GetBytes(Bytes)
+        RNG.Dispose()
         Dim New_GUID As New System.Guid(Bytes)
         m_InstanceGUID = New_GUID.ToString
     End Sub

@@ -1824,6 +1824,7 @@ Public Property SetValueOperatorEventGroup() As String
         Dim b(15) As Byte
         Dim r As New System.Security.Cryptography.RNGCryptoServiceProvider()
         r.GetBytes(b)
+        r.Dispose()
         ' The random bytes are used as they are, so the version and variant fields are random too.
         ' The string serves only as this instance's registration key.
         MyGUID = New System.Guid(b)

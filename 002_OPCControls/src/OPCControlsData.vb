@@ -398,6 +398,7 @@ Public Class OPCControlsData
         ' yields the 36-character hyphenated form used in every request ID.
         Dim RngCrypto As New RNGCryptoServiceProvider()
         RngCrypto.GetBytes(binGuid) ' Get random bytes between 0 and 255.
+        RngCrypto.Dispose()
 
         Dim newGuid As New Guid(binGuid)
         m_InstanceGUID = newGuid.ToString

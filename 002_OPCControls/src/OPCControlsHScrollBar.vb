@@ -1003,6 +1003,7 @@ DefaultValue(True)> _
         Dim byteGUID(15) As Byte 'must be 16 for new GUID
         Dim myRNG As New System.Security.Cryptography.RNGCryptoServiceProvider()
         myRNG.GetBytes(byteGUID)
+        myRNG.Dispose()
         Dim guid As New Guid(byteGUID)
         m_InstanceGUID = guid.ToString()
     End Sub

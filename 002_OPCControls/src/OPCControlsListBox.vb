@@ -1449,6 +1449,7 @@ Partial Public Class OPCControlsListBox
 
         'Execute CSP
         nCrypto.GetBytes(MyNewGUID)
+        nCrypto.Dispose()
 
         'Create GUID from returning bytes.
         myGUID = New Guid(MyNewGUID)

@@ -1659,6 +1659,7 @@ Public Class OPCControlsRadioButton : Inherits System.Windows.Forms.RadioButton
         Dim RNGCrypto As New System.Security.Cryptography.RNGCryptoServiceProvider
         Dim Bytes(15) As Byte
         RNGCrypto.GetBytes(Bytes) 'Create a new 16 byte array filled with a cryptographically strong sequence of random values
+        RNGCrypto.Dispose()
         ' Guid(Byte()) takes exactly 16 bytes; any other array length would throw.
         NewGUID = New Guid(Bytes) 'Create a new GUID based on the 16 random Bytes
         m_InstanceGUID = NewGUID.ToString 'Set the Instance Variable "m_InstanceGUID" to the RNGCrypt Random Bytes converted to a String

@@ -1446,6 +1446,7 @@ Imports System.Threading
         Dim Bytes(15) As Byte
         Dim RndNumGen As System.Security.Cryptography.RNGCryptoServiceProvider = New System.Security.Cryptography.RNGCryptoServiceProvider
         RndNumGen.GetBytes(Bytes)
+        RndNumGen.Dispose()
         ' Sixteen random bytes are used directly as a Guid. The value only has to differ
         ' between control instances.
         Dim TagGuid As Guid = New Guid(Bytes)

@@ -776,6 +776,7 @@ Imports OPCSystemsInterface
         Dim rngcsp As New RNGCryptoServiceProvider()
         ' Fill the array with a random value.
         rngcsp.GetBytes(bytes)
+        rngcsp.Dispose()
         guidResult = New Guid(bytes)
         m_InstanceGUID = guidResult.ToString
     End Sub

@@ -1129,6 +1129,7 @@ Imports OPCSystemsInterface
         Dim buffer(15) As Byte
         rng = New RNGCryptoServiceProvider
         rng.GetBytes(buffer)
+        rng.Dispose()
         value = New Guid(buffer)
         m_InstanceGUID = value.ToString
     End Sub

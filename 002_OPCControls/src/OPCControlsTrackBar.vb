@@ -1130,6 +1130,7 @@ Partial Public Class OPCControlsTrackBar
         Dim Bytes(15) As Byte
         ObjCrypto = New RNGCryptoServiceProvider
         ObjCrypto.GetBytes(Bytes)
+        ObjCrypto.Dispose()
         objGuid = New Guid(Bytes)
         m_InstanceGUID = objGuid.ToString
     End Sub

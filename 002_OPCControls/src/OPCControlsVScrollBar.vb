@@ -908,6 +908,7 @@ Public Property TextShowTimeStampFormat() As String
 
         Dim Generator As New System.Security.Cryptography.RNGCryptoServiceProvider()
         Generator.GetBytes(KeyBytes)
+        Generator.Dispose()
         InstanceGUID = New Guid(KeyBytes)
 
         m_InstanceGUID = InstanceGUID.ToString
