@@ -22,6 +22,12 @@ Public Class BarAndColourControlsTests
             Raise(vbar, "OnScroll", New ScrollEventArgs(ScrollEventType.EndScroll, 70))
             Holds("Tank.Setpoint.Value", 70.0)
             Assert.True(WaitUntil(Function() hbar.Value = 70))
+            ' A scroll event comes before the bar takes its new position.
+            Raise(hbar, "OnScroll", New ScrollEventArgs(ScrollEventType.SmallIncrement, 71))
+            Holds("Tank.Setpoint.Value", 71.0)
+            Assert.True(WaitUntil(Function() vbar.Value = 71))
+            Raise(vbar, "OnScroll", New ScrollEventArgs(ScrollEventType.SmallIncrement, 72))
+            Holds("Tank.Setpoint.Value", 72.0)
         End Using
     End Sub
 

@@ -50,6 +50,21 @@ Public Class ButtonTextBoxTests
             btn.PerformClick()
             Holds("Recipe.Index.Value", 4)
         End Using
+
+        ' A yes/no toggle of a tag that has given no good value asks nothing.
+        Dim toggle As New OPCControlsButton With {.SetValueOPCSystems = True, .SetValueOPCSystems_Tag = "Pump1.Stopped.Value",
+            .SetValueOPCSystemsDataType = OPCControlsButton.DataTypeTypes.LogicalDiscrete,
+            .SetValueOPCSystemsDiscreteValue = OPCControlsButton.SetDiscreteTypes.ToggleValueYesNo}
+        Using f = ShowForm(toggle)
+            Dim toggleAsked = False
+            Dim watch = WhenShown(Of FormYesNo)(Sub(d)
+                                                    toggleAsked = True
+                                                    d.ButtonYes.PerformClick()
+                                                End Sub)
+            toggle.PerformClick()
+            watch.Stop()
+            Assert.False(toggleAsked)
+        End Using
     End Sub
 
     ' Job 1: a number keyed on the keypad (or the small one) is written; a letter gives the number error form and no write.

@@ -95,7 +95,8 @@ Public Module Ui
     End Sub
 
     ' When a dialog of type T opens (the caller then shows it modally), Answer is run on it.
-    Public Sub WhenShown(Of T As Form)(ByVal Answer As Action(Of T))
+    ' Stopping the returned timer ends the watch.
+    Public Function WhenShown(Of T As Form)(ByVal Answer As Action(Of T)) As Timer
         Dim tm As New Timer With {.Interval = 50}
         Dim started = Now
         AddHandler tm.Tick, Sub()
@@ -105,5 +106,6 @@ Public Module Ui
                                 If d IsNot Nothing Then Answer(d)
                             End Sub
         tm.Start()
-    End Sub
+        Return tm
+    End Function
 End Module
