@@ -1,6 +1,6 @@
 <Collection("service")>
 Public Class BarAndColourControlsTests
-    ' Job 6: the track bar and both scroll bars follow a number; the track bar writes its new
+    ' The track bar and both scroll bars follow a number; the track bar writes its new
     ' position on the operator's mouse release, the scroll bars on their scroll event.
     <Fact>
     Public Sub BarsFollowNumberAndWriteNewPosition()
@@ -31,7 +31,7 @@ Public Class BarAndColourControlsTests
         End Using
     End Sub
 
-    ' Job 7: picture box and panel take their BackColor, the group box its visibility, from a
+    ' Picture box and panel take their BackColor, the group box its visibility, from a
     ' discrete tag.
     <Fact>
     Public Sub ColourAndVisibilityFollowDiscreteTag()

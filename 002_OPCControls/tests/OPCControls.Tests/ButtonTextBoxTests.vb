@@ -16,7 +16,7 @@ Public Class ButtonTextBoxTests
         Next
     End Sub
 
-    ' Job 1: a fixed value is written on click; the confirm mode writes after OK only, the yes/no mode after Yes only.
+    ' A fixed value is written on click; the confirm mode writes after OK only, the yes/no mode after Yes only.
     <Fact>
     Public Sub ButtonWritesFixedValueAndAfterConfirmOrYes()
         m_Data.WriteTag("Recipe.Index.Value", 1)
@@ -67,7 +67,7 @@ Public Class ButtonTextBoxTests
         End Using
     End Sub
 
-    ' Job 1: a number keyed on the keypad (or the small one) is written; a letter gives the number error form and no write.
+    ' A number keyed on the keypad (or the small one) is written; a letter gives the number error form and no write.
     <Fact>
     Public Sub ButtonWritesKeypadEntryAndRejectsLetters()
         m_Data.WriteTag("Tank.Setpoint.Value", 10.0)
@@ -99,7 +99,7 @@ Public Class ButtonTextBoxTests
         End Using
     End Sub
 
-    ' Job 2: the text box shows its tag's value, writes what is typed on Enter and what is keyed on its click keypad.
+    ' The text box shows its tag's value, writes what is typed on Enter and what is keyed on its click keypad.
     <Fact>
     Public Sub TextBoxShowsValueAndWritesEnteredValue()
         m_Data.WriteTag("Tank.Setpoint.Value", 20.0)
@@ -119,7 +119,7 @@ Public Class ButtonTextBoxTests
         End Using
     End Sub
 
-    ' Job 3: the keyboards type letters in the case Shift and Caps Lock give, Shift's symbols, and the text is written.
+    ' The keyboards type letters in the case Shift and Caps Lock give, Shift's symbols, and the text is written.
     <Fact>
     Public Sub KeyboardsTypeWithShiftAndCapsLock()
         m_Data.WriteTag("Recipe.Name.Value", "start")

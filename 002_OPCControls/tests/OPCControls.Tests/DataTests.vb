@@ -1,6 +1,6 @@
 <Collection("service")>
 Public Class DataTests
-    ' Job 9: AddTags brings a ValuesChanged for each tag; WriteTags changes what the service holds,
+    ' AddTags brings a ValuesChanged for each tag; WriteTags changes what the service holds,
     ' and the subscription then brings the written values.
     <Fact>
     Public Sub AddTagsRaisesValuesAndWriteTagsWrites()
@@ -16,7 +16,7 @@ Public Class DataTests
         End Using
     End Sub
 
-    ' Job 9 and the mended slip: with operator events on, a sync write of two tags writes both
+    ' With operator events on, a sync write of two tags writes both
     ' (one-element event arrays made it throw); reads and confirmed writes answer per tag, with an
     ' error code for an unknown tag (1: bad quality; 2: never confirmed).
     <Fact>
@@ -34,7 +34,7 @@ Public Class DataTests
         End Using
     End Sub
 
-    ' Job 9: OPC items on the node are written and read back, each with its own code (1 for an
+    ' OPC items on the node are written and read back, each with its own code (1 for an
     ' unknown item).
     <Fact>
     Public Sub OPCItemsWriteAndReadBack()

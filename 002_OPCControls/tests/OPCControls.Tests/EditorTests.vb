@@ -46,7 +46,7 @@ Public Class EditorTests
         d.ButtonAddTagMessage.PerformClick()
     End Sub
 
-    ' Job 12: the tag path editor's dialog browses the local service down to a parameter and
+    ' The tag path editor's dialog browses the local service down to a parameter and
     ' the editor returns its path.
     <Fact>
     Public Sub TagPathEditorReturnsBrowsedPath()
@@ -62,7 +62,7 @@ Public Class EditorTests
         End Using
     End Sub
 
-    ' Job 12: the tag message editor opens on messages not sorted by Order (slip 4), keeps them,
+    ' The tag message editor opens on messages not sorted by Order, keeps them,
     ' and returns them in Order with the added message last, formatted from the tag's Desc.
     <Fact>
     Public Sub TagMessageEditorKeepsUnsortedListAndAdds()
@@ -86,7 +86,7 @@ Public Class EditorTests
         End Using
     End Sub
 
-    ' Slip 3: a message added at run time through the control's double-click shows its value.
+    ' A message added at run time through the control's double-click shows its value.
     <Fact>
     Public Sub DoubleClickAddsMessageThatShowsItsValue()
         Call New OPCControlsData().WriteTag("Recipe.Index.Value", 7)

@@ -1,6 +1,6 @@
 <Collection("service")>
 Public Class LabelTests
-    ' Job 1: a label shows its tag's value in its float format, follows a change, and shows its
+    ' A label shows its tag's value in its float format, follows a change, and shows its
     ' bad-quality text for a tag that the service doesn't know.
     <Fact>
     Public Sub ShowsValueFollowsChangeAndBadQuality()

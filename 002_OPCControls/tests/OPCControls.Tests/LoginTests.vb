@@ -1,6 +1,6 @@
 <Collection("service")>
 Public Class LoginTests
-    ' Job 10: with a control bound to the service, LogIn answers "Success" for a listed user and
+    ' With a control bound to the service, LogIn answers "Success" for a listed user and
     ' an error for a wrong password, LogOff clears the user, and ShowUserLogIn logs in through
     ' its dialog.
     <Fact>

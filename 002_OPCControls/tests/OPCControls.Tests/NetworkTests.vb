@@ -6,7 +6,7 @@ Public Class NetworkTests
         m_Service = Service
     End Sub
 
-    ' Job 11: tags on a made-up node aliased to this machine, also written in other letter case,
+    ' Tags on a made-up node aliased to this machine, also written in other letter case,
     ' show their values on one form with a tag under this machine's own name (one destination on
     ' the service serves all these names). Each change on the service reaches its label, and no
     ' label shows bad quality while the service answers, past the watchdog time. The alias stays
@@ -34,7 +34,7 @@ Public Class NetworkTests
         End Using
     End Sub
 
-    ' Job 13: with the service stopped, a bound label turns to its bad-quality text within the
+    ' With the service stopped, a bound label turns to its bad-quality text within the
     ' watchdog time; started again, the label shows the value once the client has reconnected.
     <Fact>
     Public Sub WatchdogShowsBadQualityAndRecovers()

@@ -1,6 +1,6 @@
 <Collection("service")>
 Public Class SelectionControlsTests
-    ' Job 4: the operator's click writes the configured value: the check box (once its Checked tag
+    ' The operator's click writes the configured value: the check box (once its Checked tag
     ' has reported) the value for its new Checked state, the radio button its Checked value; a
     ' right-click on the unchecked radio button writes nothing.
     <Fact>
@@ -23,7 +23,7 @@ Public Class SelectionControlsTests
         End Using
     End Sub
 
-    ' Job 5: combo box and list box select the tag's index and write the operator's selection.
+    ' Combo box and list box select the tag's index and write the operator's selection.
     <Fact>
     Public Sub ComboBoxAndListBoxFollowIndexAndWriteSelection()
         Dim data As New OPCControlsData

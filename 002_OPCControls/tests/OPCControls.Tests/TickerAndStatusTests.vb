@@ -1,6 +1,6 @@
 <Collection("service")>
 Public Class TickerAndStatusTests
-    ' Job 8: the scrolling text joins its tag messages' values in order, each in its message's own
+    ' The scrolling text joins its tag messages' values in order, each in its message's own
     ' format; the status bar shows its tag's value.
     <Fact>
     Public Sub TickerJoinsMessagesAndStatusBarShowsValue()
