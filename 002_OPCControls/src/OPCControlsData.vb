@@ -827,15 +827,15 @@ Public Class OPCControlsData
 
 
         If m_SetValueOperatorEvent Then
-            Dim ErrorMessage(Count - 1) As String
-            Dim Descriptions(Count - 1) As Integer
+            Dim Descriptions(Count - 1) As String
+            Dim Priorities(Count - 1) As Integer
             Dim Groups(Count - 1) As String
             For i = 0 To (Count - 1)
-                ErrorMessage(i) = m_SetValueOperatorEventDescription
-                Descriptions(i) = m_SetValueOperatorEventPriority
+                Descriptions(i) = m_SetValueOperatorEventDescription
+                Priorities(i) = m_SetValueOperatorEventPriority
                 Groups(i) = m_SetValueOperatorEventGroup
             Next
-            WriteReturnValues = SyncWriteWriteValues(Tags, Values, False, Nothing, True, ErrorMessage, Descriptions, Groups, WriteUserName, WritePassword)
+            WriteReturnValues = SyncWriteWriteValues(Tags, Values, False, Nothing, True, Descriptions, Priorities, Groups, WriteUserName, WritePassword)
         Else
             WriteReturnValues = SyncWriteWriteValues(Tags, Values, False, Nothing, False, Nothing, Nothing, Nothing, WriteUserName, WritePassword)
         End If
@@ -974,7 +974,7 @@ Public Class OPCControlsData
         Dim ReturnItemsList As Integer
 
         Dim SendUpdate As Boolean
-        Dim QualityChanged As Boolean
+        Dim Quality As Boolean
         Dim AlreadyUpdated As Boolean
 
         Dim KeyName As String
@@ -1018,22 +1018,22 @@ Public Class OPCControlsData
                             'Skip if tag not in real list
                             If m_Tags.Contains(KeyName) Then
                                 Value = ReturnValuesArray((ReturnItemsList * 4) + 1)
-                                QualityChanged = CType(ReturnValuesArray((ReturnItemsList * 4) + 2), Boolean)
+                                Quality = CType(ReturnValuesArray((ReturnItemsList * 4) + 2), Boolean)
                                 TimeStamp = CType(ReturnValuesArray((ReturnItemsList * 4) + 3), Date)
 
                                 'Not in Received Tags, Add Event, add value
                                 If Not m_ReceivedTags.Contains(KeyName) Then
 
-                                    RaiseEvent ValuesChanged(KeyName, Value, QualityChanged)
-                                    RaiseEvent ValuesChangedWithTimeStamp(KeyName, Value, QualityChanged, TimeStamp)
+                                    RaiseEvent ValuesChanged(KeyName, Value, Quality)
+                                    RaiseEvent ValuesChangedWithTimeStamp(KeyName, Value, Quality, TimeStamp)
 
-                                    NewReceivedTag = New ClassReceivedTagOPCControls(KeyName, Value, QualityChanged, TimeStamp)
+                                    NewReceivedTag = New ClassReceivedTagOPCControls(KeyName, Value, Quality, TimeStamp)
 
                                     ValuesToBeSent.Enqueue(NewReceivedTag)
                                     ' A separate object is stored here from the one queued above.
                                     ' Later in-place updates of y therefore cannot alter the
                                     ' snapshot that ValuesChangedAll will report.
-                                    m_ReceivedTags.Add(KeyName, New ClassReceivedTagOPCControls(KeyName, Value, QualityChanged, TimeStamp))
+                                    m_ReceivedTags.Add(KeyName, New ClassReceivedTagOPCControls(KeyName, Value, Quality, TimeStamp))
                                 Else
                                     'Exists in received tags.  Add event if value changes only
                                     y = CType(m_ReceivedTags.Item(KeyName), ClassReceivedTagOPCControls)
@@ -1043,36 +1043,36 @@ Public Class OPCControlsData
                                     ' A bad-quality value following a bad-quality value is stored
                                     ' without raising any event, so repeated bad packets stay
                                     ' silent.
-                                    If Not y.Quality And Not QualityChanged Then
+                                    If Not y.Quality And Not Quality Then
                                         y.Value = Value
-                                        y.Quality = QualityChanged
+                                        y.Quality = Quality
                                         y.TimeStamp = TimeStamp
                                         AlreadyUpdated = True
                                     End If
                                     If Not AlreadyUpdated Then
                                         Try
-                                            If y.Quality And QualityChanged Then
-                                                If y.Value <> Value Or Not y.Quality = QualityChanged And Not y.TimeStamp = TimeStamp Then
+                                            If y.Quality And Quality Then
+                                                If y.Value <> Value Or Not y.Quality = Quality And Not y.TimeStamp = TimeStamp Then
                                                     SendUpdate = True
                                                 End If
                                             Else
-                                                If y.Quality <> QualityChanged Then SendUpdate = True
+                                                If y.Quality <> Quality Then SendUpdate = True
                                             End If
                                         Catch ex
                                             SendUpdate = True
                                         End Try
 
                                         If SendUpdate Then
-                                            RaiseEvent ValuesChanged(KeyName, Value, QualityChanged)
-                                            RaiseEvent ValuesChangedWithTimeStamp(KeyName, Value, QualityChanged, TimeStamp)
+                                            RaiseEvent ValuesChanged(KeyName, Value, Quality)
+                                            RaiseEvent ValuesChangedWithTimeStamp(KeyName, Value, Quality, TimeStamp)
 
                                             ' A new snapshot is queued before y is updated below,
                                             ' for the same reason.
-                                            ValuesToBeSent.Enqueue(New ClassReceivedTagOPCControls(KeyName, Value, QualityChanged, TimeStamp))
+                                            ValuesToBeSent.Enqueue(New ClassReceivedTagOPCControls(KeyName, Value, Quality, TimeStamp))
 
                                             'Update the last received value
                                             y.Value = Value
-                                            y.Quality = QualityChanged
+                                            y.Quality = Quality
                                             y.TimeStamp = TimeStamp
                                         End If
                                     End If
@@ -1085,20 +1085,20 @@ Public Class OPCControlsData
         End If
         If ValuesToBeSent.Count > 0 Then
             ivalue = ValuesToBeSent.Count
-            Dim AddValues(ivalue - 1) As String
-            Dim AddObjects(ivalue - 1) As Object
-            Dim AddQualities(ivalue - 1) As Boolean
-            Dim AddTimeStamps(ivalue - 1) As Date
+            Dim ChangedTags(ivalue - 1) As String
+            Dim ChangedValues(ivalue - 1) As Object
+            Dim ChangedQualities(ivalue - 1) As Boolean
+            Dim ChangedTimeStamps(ivalue - 1) As Date
             For i = 0 To (ivalue - 1)
                 NewReceivedTag = CType(ValuesToBeSent.Dequeue, ClassReceivedTagOPCControls)
-                AddValues(i) = NewReceivedTag.Name
-                AddObjects(i) = NewReceivedTag.Value
-                AddQualities(i) = NewReceivedTag.Quality
-                AddTimeStamps(i) = NewReceivedTag.TimeStamp
+                ChangedTags(i) = NewReceivedTag.Name
+                ChangedValues(i) = NewReceivedTag.Value
+                ChangedQualities(i) = NewReceivedTag.Quality
+                ChangedTimeStamps(i) = NewReceivedTag.TimeStamp
             Next
             ' Raised once per tick with every change from that tick, in the order the changes were
             ' processed. It is not raised when nothing changed.
-            RaiseEvent ValuesChangedAll(AddValues, AddObjects, AddQualities, AddTimeStamps)
+            RaiseEvent ValuesChangedAll(ChangedTags, ChangedValues, ChangedQualities, ChangedTimeStamps)
         End If
         ' Cleared last, so the next tick can process again.
         m_InProcessValuesMaster = False 'Done processing, can allow process again
