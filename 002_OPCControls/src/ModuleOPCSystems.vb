@@ -372,7 +372,7 @@ Module ModuleOPCSystems
     End Sub
     ''' <summary>
     ''' A path is dropped from the server only when no other data control and no entry in
-    ''' colTagClientValues still uses it. Unknown GUIDs return at once. RemovalList may list a path
+    ''' colTagClientValues still uses it. Unknown GUIDs return at once. StillUsedPaths may list a path
     ''' more than once; the Contains check below absorbs that.
     ''' </summary>
     Friend Sub RemoveDataControlGUID(ByVal ControlGUID As String)
@@ -381,7 +381,7 @@ Module ModuleOPCSystems
                 colDataComponents.Remove(ControlGUID)
             End If
         End SyncLock
-        Dim RemovalList As New ArrayList
+        Dim StillUsedPaths As New ArrayList
         Dim GUIDTags As Hashtable
         Dim fp As String
         SyncLock m_ListOfDataComponents.SyncRoot
@@ -397,7 +397,7 @@ Module ModuleOPCSystems
             For Each ht In m_ListOfDataComponents.Values
                 For Each fp In GUIDTags.Values
                     If ht.Contains(fp) Then
-                        RemovalList.Add(fp)
+                        StillUsedPaths.Add(fp)
                     End If
                 Next
             Next
@@ -406,11 +406,11 @@ Module ModuleOPCSystems
         SyncLock colTagClientValues.SyncRoot
             For Each fp In GUIDTags.Values
                 If colTagClientValues.Contains(fp) Then
-                    RemovalList.Add(fp)
+                    StillUsedPaths.Add(fp)
                 End If
             Next
         End SyncLock
-        For Each fp In RemovalList
+        For Each fp In StillUsedPaths
             If GUIDTags.Contains(fp) Then GUIDTags.Remove(fp)
         Next
         'fourth remove all data that is left in array and remove tags 
@@ -432,7 +432,7 @@ Module ModuleOPCSystems
         Dim fp As String
         Dim GUIDTagsToRemove As New Hashtable
         Dim GUIDTags As Hashtable
-        Dim RemovalList As New ArrayList
+        Dim StillUsedPaths As New ArrayList
         SyncLock m_ListOfDataComponents.SyncRoot
             'first see if tag is contained under this GUID
             If m_ListOfDataComponents.Contains(ControlGUID) Then
@@ -450,7 +450,7 @@ Module ModuleOPCSystems
             For Each ht In m_ListOfDataComponents.Values
                 For Each fp In GUIDTagsToRemove.Values
                     If ht.Contains(fp) Then
-                        RemovalList.Add(fp)
+                        StillUsedPaths.Add(fp)
                     End If
                 Next
             Next
@@ -459,11 +459,11 @@ Module ModuleOPCSystems
         SyncLock colTagClientValues.SyncRoot
             For Each fp In GUIDTagsToRemove.Values
                 If colTagClientValues.Contains(fp) Then
-                    RemovalList.Add(fp)
+                    StillUsedPaths.Add(fp)
                 End If
             Next
         End SyncLock
-        For Each fp In RemovalList
+        For Each fp In StillUsedPaths
             If GUIDTagsToRemove.Contains(fp) Then GUIDTagsToRemove.Remove(fp)
         Next
         'fourth remove all data that is left in array and remove tags 
@@ -715,26 +715,26 @@ Module ModuleOPCSystems
                         ' receives ciphertext.
                         If Not wtwe.UserName = "" Or Not wtwe.Password = "" Then
                             tempUserName = wtwe.UserName
-                            Dim DeCrypt As New ClassSecEncrypt("ENCRYPTION_KEY_PLACEHOLDER")
-                            Dim EncryptedPassword As String = DeCrypt.EncryptData(wtwe.Password)
+                            Dim Encryptor As New ClassSecEncrypt("ENCRYPTION_KEY_PLACEHOLDER")
+                            Dim EncryptedPassword As String = Encryptor.EncryptData(wtwe.Password)
                             tempPassword = EncryptedPassword
                         End If
                     End If
-                    Dim incempstmp, incempevent As Boolean
-                    incempstmp = wtwe.IncludeTimeStamps
-                    incempevent = wtwe.IncludeEventData
+                    Dim IncludeTimeStamps, IncludeEventData As Boolean
+                    IncludeTimeStamps = wtwe.IncludeTimeStamps
+                    IncludeEventData = wtwe.IncludeEventData
                     tags = wtwe.Tags
                     values = wtwe.Values
                     Dim valuecount As Integer = tags.GetLength(0)
-                    If incempstmp Then timestamps = wtwe.TimeStamps
-                    If incempevent Then
+                    If IncludeTimeStamps Then timestamps = wtwe.TimeStamps
+                    If IncludeEventData Then
                         enddescriptions = wtwe.EventDescriptions
                         endpriorities = wtwe.EventPriorities
                         endgroups = wtwe.EventGroups
                     End If
 
                     If valuecount > 0 Then
-                        If incempevent Then
+                        If IncludeEventData Then
                             ' The arrays grow by this request's count. ndxevent, ndxtimestamp and
                             ' ndxnormal each point to the next free slot in their set.
                             ReDim Preserve SendTagswitheventdata(ndxevent + valuecount - 1)
@@ -745,7 +745,7 @@ Module ModuleOPCSystems
                             ReDim Preserve SendEventDescriptions(ndxevent + valuecount - 1)
                             ReDim Preserve SendEventPriorities(ndxevent + valuecount - 1)
                             ReDim Preserve SendEventGroups(ndxevent + valuecount - 1)
-                        ElseIf incempstmp Then
+                        ElseIf IncludeTimeStamps Then
                             ReDim Preserve SendTagswithtimestamp(ndxtimestamp + valuecount - 1)
                             ReDim Preserve SendValueswithtimestamp(ndxtimestamp + valuecount - 1)
                             ReDim Preserve SendTimeStamps(ndxtimestamp + valuecount - 1)
@@ -754,23 +754,23 @@ Module ModuleOPCSystems
                             ReDim Preserve SendValues(ndxnormal + valuecount - 1)
                         End If
                         For count As Integer = 0 To valuecount - 1
-                            If incempevent Then
+                            If IncludeEventData Then
                                 SendTagswitheventdata(ndxevent) = tags(count)
                                 SendValueswitheventdata(ndxevent) = values(count)
                                 ' Marks whether this event entry brings its own timestamp; when it
                                 ' does not, Now is recorded below.
-                                SendSourceTimeStamps(ndxevent) = incempstmp
-                                If incempstmp Then
+                                SendSourceTimeStamps(ndxevent) = IncludeTimeStamps
+                                If IncludeTimeStamps Then
                                     SendTimeStampswitheventdata(ndxevent) = timestamps(count)
                                 Else
                                     SendTimeStampswitheventdata(ndxevent) = Now
                                 End If
-                                SendQualities(ndxevent) = incempevent
+                                SendQualities(ndxevent) = IncludeEventData
                                 SendEventDescriptions(ndxevent) = enddescriptions(count)
                                 SendEventPriorities(ndxevent) = endpriorities(count)
                                 SendEventGroups(ndxevent) = endgroups(count)
                                 ndxevent = ndxevent + 1
-                            ElseIf incempstmp Then
+                            ElseIf IncludeTimeStamps Then
                                 SendTagswithtimestamp(ndxtimestamp) = tags(count)
                                 SendValueswithtimestamp(ndxtimestamp) = values(count)
                                 SendTimeStamps(ndxtimestamp) = timestamps(count)
@@ -784,8 +784,8 @@ Module ModuleOPCSystems
                     End If
                 End If
             Next
-            Dim TagsToWriteArray As New ArrayList
-            Dim ValuesToWriteArray As New ArrayList
+            Dim NetworkNodesToWrite As New ArrayList
+            Dim RevisedNetworkNodesToWrite As New ArrayList
             'get network node
             Dim ClearSendTagsVariables As New ArrayList
             Dim ClearSendValuesVariables As New ArrayList
@@ -800,8 +800,8 @@ Module ModuleOPCSystems
             Dim TempTag, TempNetworkNode, TempRevisedNetworkNode, TempShortName As String
             'run through SendTags and validate they can be written
             If ndxnormal > 0 Then
-                ' One entry per original node name. TagsToWriteArray holds that name, and
-                ' ValuesToWriteArray holds the resolved node at the same index; the alias is used
+                ' One entry per original node name. NetworkNodesToWrite holds that name, and
+                ' RevisedNetworkNodesToWrite holds the resolved node at the same index; the alias is used
                 ' only to connect. Tags are matched to a node by the name in their path, not by
                 ' the alias.
                 For Each TempTag In SendTags
@@ -809,17 +809,17 @@ Module ModuleOPCSystems
                     If TempNetworkNode = "" Then TempNetworkNode = "localhost"
                     TempRevisedNetworkNode = GetNetworkNodeAlias(TempNetworkNode)
                     If TempRevisedNetworkNode = "" Then TempRevisedNetworkNode = TempNetworkNode
-                    If Not TagsToWriteArray.Contains(TempNetworkNode) Then
-                        TagsToWriteArray.Add(TempNetworkNode)
-                        ValuesToWriteArray.Add(TempRevisedNetworkNode)
+                    If Not NetworkNodesToWrite.Contains(TempNetworkNode) Then
+                        NetworkNodesToWrite.Add(TempNetworkNode)
+                        RevisedNetworkNodesToWrite.Add(TempRevisedNetworkNode)
                     End If
                 Next
                 'now send service write tag values
-                If TagsToWriteArray.Count > 0 Then
-                    For incount = 0 To TagsToWriteArray.Count - 1
+                If NetworkNodesToWrite.Count > 0 Then
+                    For incount = 0 To NetworkNodesToWrite.Count - 1
                         'clear all variables
-                        TempNetworkNode = CType(TagsToWriteArray.Item(incount), String)
-                        TempRevisedNetworkNode = CType(ValuesToWriteArray.Item(incount), String)
+                        TempNetworkNode = CType(NetworkNodesToWrite.Item(incount), String)
+                        TempRevisedNetworkNode = CType(RevisedNetworkNodesToWrite.Item(incount), String)
                         ClearSendTagsVariables.Clear()
                         ClearSendValuesVariables.Clear()
                         'load all tagvalues for network node
@@ -862,16 +862,16 @@ Module ModuleOPCSystems
                     If TempNetworkNode = "" Then TempNetworkNode = "localhost"
                     TempRevisedNetworkNode = GetNetworkNodeAlias(TempNetworkNode)
                     If TempRevisedNetworkNode = "" Then TempRevisedNetworkNode = TempNetworkNode
-                    If Not TagsToWriteArray.Contains(TempNetworkNode) Then
-                        TagsToWriteArray.Add(TempNetworkNode)
-                        ValuesToWriteArray.Add(TempRevisedNetworkNode)
+                    If Not NetworkNodesToWrite.Contains(TempNetworkNode) Then
+                        NetworkNodesToWrite.Add(TempNetworkNode)
+                        RevisedNetworkNodesToWrite.Add(TempRevisedNetworkNode)
                     End If
                 Next
-                If TagsToWriteArray.Count > 0 Then
-                    For incount = 0 To TagsToWriteArray.Count - 1
+                If NetworkNodesToWrite.Count > 0 Then
+                    For incount = 0 To NetworkNodesToWrite.Count - 1
                         'clear all variables
-                        TempNetworkNode = CType(TagsToWriteArray.Item(incount), String)
-                        TempRevisedNetworkNode = CType(ValuesToWriteArray.Item(incount), String)
+                        TempNetworkNode = CType(NetworkNodesToWrite.Item(incount), String)
+                        TempRevisedNetworkNode = CType(RevisedNetworkNodesToWrite.Item(incount), String)
                         ClearSendTagsVariables.Clear()
                         ClearSendValuesVariables.Clear()
                         ClearTimeStampsVariables.Clear()
@@ -920,16 +920,16 @@ Module ModuleOPCSystems
                     If TempNetworkNode = "" Then TempNetworkNode = "localhost"
                     TempRevisedNetworkNode = GetNetworkNodeAlias(TempNetworkNode)
                     If TempRevisedNetworkNode = "" Then TempRevisedNetworkNode = TempNetworkNode
-                    If Not TagsToWriteArray.Contains(TempNetworkNode) Then
-                        TagsToWriteArray.Add(TempNetworkNode)
-                        ValuesToWriteArray.Add(TempRevisedNetworkNode)
+                    If Not NetworkNodesToWrite.Contains(TempNetworkNode) Then
+                        NetworkNodesToWrite.Add(TempNetworkNode)
+                        RevisedNetworkNodesToWrite.Add(TempRevisedNetworkNode)
                     End If
                 Next
-                If TagsToWriteArray.Count > 0 Then
-                    For incount = 0 To TagsToWriteArray.Count - 1
+                If NetworkNodesToWrite.Count > 0 Then
+                    For incount = 0 To NetworkNodesToWrite.Count - 1
                         'clear all variables
-                        TempNetworkNode = CType(TagsToWriteArray.Item(incount), String)
-                        TempRevisedNetworkNode = CType(ValuesToWriteArray.Item(incount), String)
+                        TempNetworkNode = CType(NetworkNodesToWrite.Item(incount), String)
+                        TempRevisedNetworkNode = CType(RevisedNetworkNodesToWrite.Item(incount), String)
                         ClearSendTagsVariables.Clear()
                         ClearSendValuesVariables.Clear()
                         ClearTimeStampsVariables.Clear()
@@ -1008,8 +1008,8 @@ Module ModuleOPCSystems
         Dim tempPassword As String
         If Not WriteUserName = "" Or Not WritePassword = "" Then
             tempUserName = WriteUserName
-            Dim DeCrypt As New ClassSecEncrypt("ENCRYPTION_KEY_PLACEHOLDER")
-            Dim EncryptedPassword As String = DeCrypt.EncryptData(WritePassword)
+            Dim Encryptor As New ClassSecEncrypt("ENCRYPTION_KEY_PLACEHOLDER")
+            Dim EncryptedPassword As String = Encryptor.EncryptData(WritePassword)
             tempPassword = EncryptedPassword
         Else
             tempUserName = CurrentUserName
@@ -1081,8 +1081,8 @@ Module ModuleOPCSystems
             Next
         End If
 
-        Dim TagsToWriteArray As New ArrayList
-        Dim ValuesToWriteArray As New ArrayList
+        Dim NetworkNodesToWrite As New ArrayList
+        Dim RevisedNetworkNodesToWrite As New ArrayList
         'get network node
         Dim ClearSendTagsVariables As New ArrayList
         Dim ClearSendValuesVariables As New ArrayList
@@ -1104,17 +1104,17 @@ Module ModuleOPCSystems
                 If TempNetworkNode = "" Then TempNetworkNode = "localhost"
                 TempRevisedNetworkNode = GetNetworkNodeAlias(TempNetworkNode)
                 If TempRevisedNetworkNode = "" Then TempRevisedNetworkNode = TempNetworkNode
-                If Not TagsToWriteArray.Contains(TempNetworkNode) Then
-                    TagsToWriteArray.Add(TempNetworkNode)
-                    ValuesToWriteArray.Add(TempRevisedNetworkNode)
+                If Not NetworkNodesToWrite.Contains(TempNetworkNode) Then
+                    NetworkNodesToWrite.Add(TempNetworkNode)
+                    RevisedNetworkNodesToWrite.Add(TempRevisedNetworkNode)
                 End If
             Next
             'now send service write tag values
-            If TagsToWriteArray.Count > 0 Then
-                For incount = 0 To TagsToWriteArray.Count - 1
+            If NetworkNodesToWrite.Count > 0 Then
+                For incount = 0 To NetworkNodesToWrite.Count - 1
                     'clear all variables
-                    TempNetworkNode = CType(TagsToWriteArray.Item(incount), String)
-                    TempRevisedNetworkNode = CType(ValuesToWriteArray.Item(incount), String)
+                    TempNetworkNode = CType(NetworkNodesToWrite.Item(incount), String)
+                    TempRevisedNetworkNode = CType(RevisedNetworkNodesToWrite.Item(incount), String)
                     ClearSendTagsVariables.Clear()
                     ClearSendValuesVariables.Clear()
                     ClearReturnArguments.Clear()
@@ -1168,16 +1168,16 @@ Module ModuleOPCSystems
                 If TempNetworkNode = "" Then TempNetworkNode = "localhost"
                 TempRevisedNetworkNode = GetNetworkNodeAlias(TempNetworkNode)
                 If TempRevisedNetworkNode = "" Then TempRevisedNetworkNode = TempNetworkNode
-                If Not TagsToWriteArray.Contains(TempNetworkNode) Then
-                    TagsToWriteArray.Add(TempNetworkNode)
-                    ValuesToWriteArray.Add(TempRevisedNetworkNode)
+                If Not NetworkNodesToWrite.Contains(TempNetworkNode) Then
+                    NetworkNodesToWrite.Add(TempNetworkNode)
+                    RevisedNetworkNodesToWrite.Add(TempRevisedNetworkNode)
                 End If
             Next
-            If TagsToWriteArray.Count > 0 Then
-                For incount = 0 To TagsToWriteArray.Count - 1
+            If NetworkNodesToWrite.Count > 0 Then
+                For incount = 0 To NetworkNodesToWrite.Count - 1
                     'clear all variables
-                    TempNetworkNode = CType(TagsToWriteArray.Item(incount), String)
-                    TempRevisedNetworkNode = CType(ValuesToWriteArray.Item(incount), String)
+                    TempNetworkNode = CType(NetworkNodesToWrite.Item(incount), String)
+                    TempRevisedNetworkNode = CType(RevisedNetworkNodesToWrite.Item(incount), String)
                     ClearSendTagsVariables.Clear()
                     ClearSendValuesVariables.Clear()
                     ClearTimeStampsVariables.Clear()
@@ -1237,16 +1237,16 @@ Module ModuleOPCSystems
                 If TempNetworkNode = "" Then TempNetworkNode = "localhost"
                 TempRevisedNetworkNode = GetNetworkNodeAlias(TempNetworkNode)
                 If TempRevisedNetworkNode = "" Then TempRevisedNetworkNode = TempNetworkNode
-                If Not TagsToWriteArray.Contains(TempNetworkNode) Then
-                    TagsToWriteArray.Add(TempNetworkNode)
-                    ValuesToWriteArray.Add(TempRevisedNetworkNode)
+                If Not NetworkNodesToWrite.Contains(TempNetworkNode) Then
+                    NetworkNodesToWrite.Add(TempNetworkNode)
+                    RevisedNetworkNodesToWrite.Add(TempRevisedNetworkNode)
                 End If
             Next
-            If TagsToWriteArray.Count > 0 Then
-                For incount = 0 To TagsToWriteArray.Count - 1
+            If NetworkNodesToWrite.Count > 0 Then
+                For incount = 0 To NetworkNodesToWrite.Count - 1
                     'clear all variables
-                    TempNetworkNode = CType(TagsToWriteArray.Item(incount), String)
-                    TempRevisedNetworkNode = CType(ValuesToWriteArray.Item(incount), String)
+                    TempNetworkNode = CType(NetworkNodesToWrite.Item(incount), String)
+                    TempRevisedNetworkNode = CType(RevisedNetworkNodesToWrite.Item(incount), String)
                     ClearSendTagsVariables.Clear()
                     ClearSendValuesVariables.Clear()
                     ClearTimeStampsVariables.Clear()
@@ -1641,8 +1641,8 @@ Module ModuleOPCSystems
         If Not CurrentUserName = NewUserName Then RefreshAll = True
         CurrentUserName = NewUserName
         'doubly encrypt the password before sending the password
-        Dim DeCrypt As New ClassSecEncrypt("ENCRYPTION_KEY_PLACEHOLDER")
-        Dim EncryptedPassword As String = DeCrypt.EncryptData(NewPassword)
+        Dim Encryptor As New ClassSecEncrypt("ENCRYPTION_KEY_PLACEHOLDER")
+        Dim EncryptedPassword As String = Encryptor.EncryptData(NewPassword)
         If Not EncryptedPassword = CurrentEncryptedPassword Then
             RefreshAll = True
         End If
