@@ -21,17 +21,17 @@ Public Class FormTagMessages
             ' Returns a new array in Order sequence and leaves the stored array unchanged. The
             ' entries themselves are shared, so a caller's edits reach this form's list.
             If m_TagMessages Is Nothing Then Return Nothing
-            Dim TrendTagCounter, MinOrderSet As Integer
+            Dim CurrentOrder, NextOrder As Integer
             Dim TagMessage As ClassScrollingTextTag
             Dim MyTagMessages(m_TagMessages.Length - 1) As ClassScrollingTextTag
-            TrendTagCounter = 0
+            CurrentOrder = 0
             Dim i As Integer = 0
             ' Builds the result in ascending Order, one distinct Order value per pass. The first
             ' pass (counter 0) also takes every negative Order, and entries that share an Order
             ' keep their array order. Example: Orders {3, -1, 1, 3} come out as -1, 1, 3, 3.
             While i < m_TagMessages.Length
                 For Each TagMessage In m_TagMessages
-                    If (TagMessage.Order = TrendTagCounter) Or (TagMessage.Order < 0 And TrendTagCounter = 0) Then
+                    If (TagMessage.Order = CurrentOrder) Or (TagMessage.Order < 0 And CurrentOrder = 0) Then
                         MyTagMessages(i) = TagMessage
                         i += 1
                     End If
@@ -39,13 +39,13 @@ Public Class FormTagMessages
                 ' The next pass uses the smallest Order above the current one. Every Order is
                 ' either 0, negative or one of the visited values, so each entry is copied on
                 ' exactly one pass and the loop ends.
-                MinOrderSet = Integer.MaxValue
+                NextOrder = Integer.MaxValue
                 For Each TagMessage In m_TagMessages
-                    If MinOrderSet > TagMessage.Order And TagMessage.Order > TrendTagCounter Then
-                        MinOrderSet = TagMessage.Order
+                    If NextOrder > TagMessage.Order And TagMessage.Order > CurrentOrder Then
+                        NextOrder = TagMessage.Order
                     End If
                 Next
-                TrendTagCounter = MinOrderSet
+                CurrentOrder = NextOrder
             End While
             Return MyTagMessages
         End Get
@@ -177,7 +177,7 @@ Public Class FormTagMessages
     Private Sub RefreshServices(ByRef RootNode As TreeNode)
         Dim ComputerList() As String
         Dim NewNode As TreeNode
-        Dim ComputerName, Computer As String
+        Dim Computer As String
 
         Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         ComputerList = ModuleNetworkConnect.ReturnHosts()
@@ -185,14 +185,13 @@ Public Class FormTagMessages
         ' already gone.
         If ComputerList Is Nothing Then Exit Sub
         For Each Computer In ComputerList
-            ComputerName = Computer
-            NewNode = RootNode.Nodes.Add(ComputerName)
+            NewNode = RootNode.Nodes.Add(Computer)
             NewNode.ImageIndex = 4
             NewNode.Tag = "NetworkNode"
             ' Adding an Empty Node to each of the Computers causes Explorer like behaviour because it gives the impression
             '  that a Computer Node can be expanded. Thus causing the Node Expanded Event to be raised only when
             '  a Computer Node is expanded by the user. SelectedNode is set in the NodeExpanded Event.
-            NewNode = NewNode.Nodes.Add(ComputerName)
+            NewNode = NewNode.Nodes.Add(Computer)
             NewNode.ImageIndex = 1
             NewNode.Tag = "Empty"
         Next
@@ -460,21 +459,21 @@ Public Class FormTagMessages
     Private Sub AddTagMessage()
         If TextBoxPenToAdd.Text = "" Then Exit Sub
         Dim ScrollingTagMessage As ClassScrollingTextTag
-        Dim TagName As String = TextBoxPenToAdd.Text
+        Dim FullTagText As String = TextBoxPenToAdd.Text
         Dim MaxOrder As Integer
         Dim TagFound As Boolean
         Dim i As Integer
         Dim ShortName As String = GetShortNameFromTag(TextBoxPenToAdd.Text)
-        Dim PageName, TagPath As String
-        Dim Node As ClassScrollingTextTag
+        Dim TagName, GroupPath As String
+        Dim ExistingMessage As ClassScrollingTextTag
 
         ' A new entry gets one more than the largest Order, counting from 0. Orders {1, 4} give 5,
         ' and an empty list gives 1.
         MaxOrder = 0
         If Not m_TagMessages Is Nothing Then
-            For Each Node In m_TagMessages
-                If Node.Order > MaxOrder Then
-                    MaxOrder = Node.Order
+            For Each ExistingMessage In m_TagMessages
+                If ExistingMessage.Order > MaxOrder Then
+                    MaxOrder = ExistingMessage.Order
                 End If
             Next
         End If
@@ -487,24 +486,24 @@ Public Class FormTagMessages
         FalseValue = "False"
 
         Dim ShortNameParts() As String
-        ' Splits the short name into groups, tag and parameter. "G1.G2.Pump.Value" gives PageName
-        ' "Pump" and TagPath "G1.G2", while "Pump.Value" gives PageName "Pump" and TagPath "". The
+        ' Splits the short name into groups, tag and parameter. "G1.G2.Pump.Value" gives TagName
+        ' "Pump" and GroupPath "G1.G2", while "Pump.Value" gives TagName "Pump" and GroupPath "". The
         ' parameter part is not used.
         ShortNameParts = Split(ShortName, ".")
         If ShortNameParts.GetLength(0) > 2 Then
-            PageName = ShortNameParts(ShortNameParts.GetLength(0) - 2)
-            TagPath = ShortNameParts(0)
+            TagName = ShortNameParts(ShortNameParts.GetLength(0) - 2)
+            GroupPath = ShortNameParts(0)
             For i = 1 To ShortNameParts.GetLength(0) - 3
-                TagPath &= "." & ShortNameParts(i)
+                GroupPath &= "." & ShortNameParts(i)
             Next
             TagFound = True
         ElseIf ShortNameParts.GetLength(0) = 2 Then
-            PageName = ShortNameParts(0)
-            TagPath = ""
+            TagName = ShortNameParts(0)
+            GroupPath = ""
             TagFound = True
         Else
-            PageName = ""
-            TagPath = ""
+            TagName = ""
+            GroupPath = ""
             TagFound = False
         End If
 
@@ -512,8 +511,8 @@ Public Class FormTagMessages
             ' Desc and Units are read with the "Value" argument whatever parameter was picked.
             ' With "Flow" and "gpm", FormatFloat becomes "Flow 0.000 gpm", FormatInteger becomes
             ' "Flow 0 gpm" and the true text becomes "Flow is True".
-            Description = CStr(mOPCSystems.GetTag_Parameter_Value("Value", "Desc", PageName, TagPath))
-            Units = CStr(mOPCSystems.GetTag_Parameter_Value("Value", "Units", PageName, TagPath))
+            Description = CStr(mOPCSystems.GetTag_Parameter_Value("Value", "Desc", TagName, GroupPath))
+            Units = CStr(mOPCSystems.GetTag_Parameter_Value("Value", "Units", TagName, GroupPath))
             If Description <> "" Then
                 TrueValue = Description & " is True"
                 FalseValue = Description & " is False"
@@ -541,7 +540,7 @@ Public Class FormTagMessages
         End If
         ScrollingTagMessage = New ClassScrollingTextTag
         ' The stored TagPath is the full text, node prefix included, not the short name.
-        ScrollingTagMessage.TagPath = TagName
+        ScrollingTagMessage.TagPath = FullTagText
         ScrollingTagMessage.Order = MaxOrder + 1
         ScrollingTagMessage.FormatFloat = FormatFloat
         ScrollingTagMessage.FormatInteger = FormatInteger
@@ -549,13 +548,13 @@ Public Class FormTagMessages
         ScrollingTagMessage.FormatBooleanFalse = FalseValue
         ReDim Preserve m_TagMessages(m_TagMessages.Length)
         m_TagMessages(m_TagMessages.Length - 1) = ScrollingTagMessage
-        ListViewTrendPointsToAdd.Items.Add(TagName)
+        ListViewTrendPointsToAdd.Items.Add(FullTagText)
     End Sub
     Friend Sub RefreshPenList()
-        Dim TagPen As ClassScrollingTextTag
+        Dim TagMessage As ClassScrollingTextTag
         ListViewTrendPointsToAdd.Clear()
-        For Each TagPen In m_TagMessages
-            ListViewTrendPointsToAdd.Items.Add(TagPen.TagPath)
+        For Each TagMessage In m_TagMessages
+            ListViewTrendPointsToAdd.Items.Add(TagMessage.TagPath)
         Next
     End Sub
 
@@ -568,12 +567,12 @@ Public Class FormTagMessages
             PropertyGridPenAttributes.SelectedObject = Nothing
             Exit Sub
         End If
-        Dim TagPen As ClassScrollingTextTag
-        TagPen = m_TagMessages(i)
-        If TagPen Is Nothing Then
+        Dim TagMessage As ClassScrollingTextTag
+        TagMessage = m_TagMessages(i)
+        If TagMessage Is Nothing Then
             PropertyGridPenAttributes.SelectedObject = Nothing
         Else
-            PropertyGridPenAttributes.SelectedObject = TagPen
+            PropertyGridPenAttributes.SelectedObject = TagMessage
         End If
     End Sub
 
