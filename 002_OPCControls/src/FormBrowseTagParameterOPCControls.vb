@@ -1367,16 +1367,16 @@ NetworkNodePreparationComplete:
             Dim DirectOPCAccessPath As String = ""
 
 
-            Dim UpdateRation As Double
+            Dim UpdateRate As Double
             ' The rate text is parsed with the current culture. Text that cannot be parsed,
             ' including empty text, falls back to 1.
             Try
-                UpdateRation = Convert.ToDouble(Me.TextBoxDirectOPCUpdateRate.Text)
+                UpdateRate = Convert.ToDouble(Me.TextBoxDirectOPCUpdateRate.Text)
             Catch ex As Exception
-                UpdateRation = CDbl(1)
+                UpdateRate = 1
             End Try
 
-            DirectOPCTag = DirectOPCTag & ":" & "DirectOPCUpdateRate:" & UpdateRation.ToString
+            DirectOPCTag = DirectOPCTag & ":" & "DirectOPCUpdateRate:" & UpdateRate.ToString
 
             OPCDataType = ""
             Try
