@@ -132,17 +132,17 @@ namespace Zenrolor.Codd.Session
         {
             //为了解决不必要的资源浪费，此对象中维护了一个字典集合
             //使用时如果没有就创建，有就使用
-            DbSession factory = null;
+            DbSession session = null;
             //尝试获取对象
-            if (!dbSessionFactoryList.TryGetValue(connectionString, out factory))
+            if (!dbSessionFactoryList.TryGetValue(connectionString, out session))
             {
                 //如果不存在就创建一个对象，缺陷就是使用SqlClient底层构建
                 DbProviderFactory dbFactory = System.Data.SqlClient.SqlClientFactory.Instance;
-                factory = new DbSession(dbFactory, connectionString);
+                session = new DbSession(dbFactory, connectionString);
                 //存储对象，以便后续使用
-                dbSessionFactoryList.Add(connectionString, factory);
+                dbSessionFactoryList.Add(connectionString, session);
             }
-            return factory;
+            return session;
         }
 
     }
