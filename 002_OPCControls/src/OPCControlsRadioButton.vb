@@ -3858,8 +3858,8 @@ Public Class OPCControlsRadioButton : Inherits System.Windows.Forms.RadioButton
     ''' <summary>
     ''' Writes the configured value for SetValueOPCSystemsDataType to SetValueOPCSystems_Tag. Four
     ''' conditions must hold: m_EnableSetValue, SetValueOPCSystems True, a non-empty path, and Checked;
-    ''' an unchecked button writes nothing. Every
-    ''' exception in the write is swallowed, so a failed write leaves no trace here.
+    ''' an unchecked button writes nothing. Every exception in the write is swallowed, so a failed
+    ''' write leaves no trace here.
     ''' </summary>
     Private Sub WriteValue()
 
@@ -3871,9 +3871,8 @@ Public Class OPCControlsRadioButton : Inherits System.Windows.Forms.RadioButton
             Dim Value As Object
             Dim TagPath As String = m_SetValueTagPath
 
-            ' This local hides the control's Enabled property inside WriteValue. Here it only
-            ' records that m_SetValueDataType matched one of the four cases.
-            Dim Enabled As Boolean = False ' Enable when Permission is Setup
+            ' Records that m_SetValueDataType matched one of the four cases.
+            Dim DataTypeMatched As Boolean = False
 
             Try
 
@@ -3885,32 +3884,32 @@ Public Class OPCControlsRadioButton : Inherits System.Windows.Forms.RadioButton
                         If Checked Then
                             Value = m_SetValueFloatValueChecked
                         End If
-                        Enabled = True
+                        DataTypeMatched = True
 
                     Case DataTypeTypes.IntegerNumber
 
                         If Checked Then
                             Value = m_SetValueIntegerValueChecked
                         End If
-                        Enabled = True
+                        DataTypeMatched = True
 
                     Case DataTypeTypes.LogicalDiscrete
 
                         If Checked Then
                             Value = m_SetValueBooleanValueChecked
                         End If
-                        Enabled = True
+                        DataTypeMatched = True
 
                     Case DataTypeTypes.TextString
 
                         If Checked Then
                             Value = m_SetValueStringValueChecked
                         End If
-                        Enabled = True
+                        DataTypeMatched = True
 
                 End Select
 
-                If Enabled AndAlso Checked Then
+                If DataTypeMatched AndAlso Checked Then
                     ' Single-element arrays: one path and one value per write.
                     Dim TagPaths(0) As String, TagValues(0) As Object
                     TagPaths(0) = TagPath
