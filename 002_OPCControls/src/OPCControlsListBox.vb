@@ -1497,7 +1497,7 @@ ByVal TimeStamp As System.DateTime)
         Dim TagType As UpdateDataTypes
 
         Dim bValue As Boolean
-        Dim f32Value As Double
+        Dim f64Value As Double
         Dim s16Value As Short
         Dim s32Value As Integer
         Dim s64Value As Long
@@ -1518,7 +1518,7 @@ ByVal TimeStamp As System.DateTime)
             Else
                 If Value.GetType Is GetType(Double) Then
                     TagType = UpdateDataTypes.DoubleFloat
-                    f32Value = Value
+                    f64Value = Value
                 ElseIf Value.GetType Is GetType(Integer) Then
                     TagType = UpdateDataTypes.IntegerNumber
                     s32Value = Value
@@ -1578,7 +1578,7 @@ ByVal TimeStamp As System.DateTime)
                     Select Case TagType
                         Case UpdateDataTypes.DoubleFloat
                             m_LastIndexDataType = UpdateDataTypes.DoubleFloat
-                            LBIndex = f32Value
+                            LBIndex = f64Value
                             ' While the operator has focus and
                             ' SelectedIndexOPCSystemsDisableUpdateWithFocus is True, live values
                             ' do not move the selection under the operator's hand. The value is
@@ -1735,7 +1735,7 @@ ByVal TimeStamp As System.DateTime)
                                 ' These are .NET custom numeric formats. With "0.000", 12.34567
                                 ' shows as "12.346". The float format serves Double and Single,
                                 ' and the integer format serves every integer width.
-                                Me.Text = f32Value.ToString(m_TextFormatFloat)
+                                Me.Text = f64Value.ToString(m_TextFormatFloat)
                             Case UpdateDataTypes.IntegerNumber
                                 Me.Text = s32Value.ToString(m_TextFormatInteger)
                             Case UpdateDataTypes.LogicalDiscrete
@@ -1790,7 +1790,7 @@ ByVal TimeStamp As System.DateTime)
                             ' Any non-zero number counts as True, including negatives and
                             ' fractions such as 0.5. A Double NaN also counts as True, because NaN
                             ' <> 0.
-                            If f32Value <> 0 Then
+                            If f64Value <> 0 Then
                                 m_ForeColorTagV01Value = True
                             Else
                                 m_ForeColorTagV01Value = False
@@ -1883,7 +1883,7 @@ ByVal TimeStamp As System.DateTime)
                 Try
                     Select Case TagType
                         Case UpdateDataTypes.DoubleFloat
-                            If f32Value <> 0 Then
+                            If f64Value <> 0 Then
                                 m_ForeColorTagV02Value = True
                             Else
                                 m_ForeColorTagV02Value = False
@@ -1971,7 +1971,7 @@ ByVal TimeStamp As System.DateTime)
                 Try
                     Select Case TagType
                         Case UpdateDataTypes.DoubleFloat
-                            If f32Value <> 0 Then
+                            If f64Value <> 0 Then
                                 m_ForeColorTagV03Value = True
                             Else
                                 m_ForeColorTagV03Value = False
@@ -2059,7 +2059,7 @@ ByVal TimeStamp As System.DateTime)
                 Try
                     Select Case TagType
                         Case UpdateDataTypes.DoubleFloat
-                            If f32Value <> 0 Then
+                            If f64Value <> 0 Then
                                 m_ForeColorTagV04Value = True
                             Else
                                 m_ForeColorTagV04Value = False
@@ -2147,7 +2147,7 @@ ByVal TimeStamp As System.DateTime)
                 Try
                     Select Case TagType
                         Case UpdateDataTypes.DoubleFloat
-                            If f32Value <> 0 Then
+                            If f64Value <> 0 Then
                                 m_ForeColorTagV05Value = True
                             Else
                                 m_ForeColorTagV05Value = False
@@ -2330,7 +2330,7 @@ ByVal TimeStamp As System.DateTime)
                 Try
                     Select Case TagType
                         Case UpdateDataTypes.DoubleFloat
-                            If f32Value <> 0 Then
+                            If f64Value <> 0 Then
                                 m_BackgroundTagV01Value = True
                             Else
                                 m_BackgroundTagV01Value = False
@@ -2418,7 +2418,7 @@ ByVal TimeStamp As System.DateTime)
                 Try
                     Select Case TagType
                         Case UpdateDataTypes.DoubleFloat
-                            If f32Value <> 0 Then
+                            If f64Value <> 0 Then
                                 m_BackgroundTagV02Value = True
                             Else
                                 m_BackgroundTagV02Value = False
@@ -2506,7 +2506,7 @@ ByVal TimeStamp As System.DateTime)
                 Try
                     Select Case TagType
                         Case UpdateDataTypes.DoubleFloat
-                            If f32Value <> 0 Then
+                            If f64Value <> 0 Then
                                 m_BackgroundTagV03Value = True
                             Else
                                 m_BackgroundTagV03Value = False
@@ -2594,7 +2594,7 @@ ByVal TimeStamp As System.DateTime)
                 Try
                     Select Case TagType
                         Case UpdateDataTypes.DoubleFloat
-                            If f32Value <> 0 Then
+                            If f64Value <> 0 Then
                                 m_BackgroundTagV04Value = True
                             Else
                                 m_BackgroundTagV04Value = False
@@ -2682,7 +2682,7 @@ ByVal TimeStamp As System.DateTime)
                 Try
                     Select Case TagType
                         Case UpdateDataTypes.DoubleFloat
-                            If f32Value <> 0 Then
+                            If f64Value <> 0 Then
                                 m_BackgroundTagV05Value = True
                             Else
                                 m_BackgroundTagV05Value = False
@@ -2859,7 +2859,7 @@ ByVal TimeStamp As System.DateTime)
                 Try
                     Select Case TagType
                         Case UpdateDataTypes.DoubleFloat
-                            If f32Value <> 0 Then
+                            If f64Value <> 0 Then
                                 Me.Enabled = m_EnabledOnTrue
                             Else
                                 Me.Enabled = Not m_EnabledOnTrue
@@ -2953,7 +2953,7 @@ ByVal TimeStamp As System.DateTime)
                     Dim LocalValue As Double
                     Select Case TagType
                         Case UpdateDataTypes.DoubleFloat
-                            Me.Left = Int(f32Value * m_Location_X_Gain) + m_Location_X_Offset
+                            Me.Left = Int(f64Value * m_Location_X_Gain) + m_Location_X_Offset
 
                         Case UpdateDataTypes.IntegerNumber
                             ' Integer values are widened to Double before the multiply, so Gain
@@ -3033,7 +3033,7 @@ ByVal TimeStamp As System.DateTime)
                     Dim LocalValue As Double
                     Select Case TagType
                         Case UpdateDataTypes.DoubleFloat
-                            Me.Top = Int(f32Value * m_Location_Y_Gain) + m_Location_Y_Offset
+                            Me.Top = Int(f64Value * m_Location_Y_Gain) + m_Location_Y_Offset
 
                         Case UpdateDataTypes.IntegerNumber
                             LocalValue = s32Value
@@ -3104,7 +3104,7 @@ ByVal TimeStamp As System.DateTime)
                     Dim LocalValue As Double
                     Select Case TagType
                         Case UpdateDataTypes.DoubleFloat
-                            Me.Width = Int(f32Value * m_Size_Width_Gain) + m_Size_Width_Offset
+                            Me.Width = Int(f64Value * m_Size_Width_Gain) + m_Size_Width_Offset
 
                         Case UpdateDataTypes.IntegerNumber
                             LocalValue = s32Value
@@ -3174,7 +3174,7 @@ ByVal TimeStamp As System.DateTime)
                     Dim LocalValue As Double
                     Select Case TagType
                         Case UpdateDataTypes.DoubleFloat
-                            Me.Height = Int(f32Value * m_Size_Height_Gain) + m_Size_Height_Offset
+                            Me.Height = Int(f64Value * m_Size_Height_Gain) + m_Size_Height_Offset
 
                         Case UpdateDataTypes.IntegerNumber
                             LocalValue = s32Value
@@ -3250,7 +3250,7 @@ ByVal TimeStamp As System.DateTime)
                     Try
                         Select Case TagType
                             Case UpdateDataTypes.DoubleFloat
-                                Me.Tag = f32Value.ToString(m_TagFormatFloat)
+                                Me.Tag = f64Value.ToString(m_TagFormatFloat)
 
                             Case UpdateDataTypes.IntegerNumber
                                 Me.Tag = s32Value.ToString(m_TagFormatInteger)
@@ -3307,7 +3307,7 @@ ByVal TimeStamp As System.DateTime)
                 Try
                     Select Case TagType
                         Case UpdateDataTypes.DoubleFloat
-                            If f32Value <> 0 Then
+                            If f64Value <> 0 Then
                                 Me.Visible = m_VisibleOnTrue
                             Else
                                 Me.Visible = Not m_VisibleOnTrue
