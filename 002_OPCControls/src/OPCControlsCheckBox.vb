@@ -1753,10 +1753,10 @@ Imports OPCSystemsInterface.ModuleOPCSystems
                 Dim UShortInteger As UShort = CType(Value, UShort)
             ElseIf Value.GetType Is GetType(SByte) Then
                 ValueType = OPCControlsCheckBox.UpdateDataTypes.SByteInteger
-                Dim ShortInteger As SByte = CType(Value, SByte)
+                Dim SByteInteger As SByte = CType(Value, SByte)
             ElseIf Value.GetType Is GetType(Byte) Then
                 ValueType = OPCControlsCheckBox.UpdateDataTypes.ByteInteger
-                Dim ShortInteger As Byte = CType(Value, Byte)
+                Dim ByteInteger As Byte = CType(Value, Byte)
             ElseIf Value.GetType Is GetType(Single) Then
                 ValueType = OPCControlsCheckBox.UpdateDataTypes.SingleFloat
                 Dim SingleFloat As Single = CType(Value, Single)
@@ -1818,11 +1818,11 @@ Imports OPCSystemsInterface.ModuleOPCSystems
                             Dim UShortInteger As UShort = CType(Value, UShort)
                             Me.Text = UShortInteger.ToString(m_TextFormatInteger)
                         Case OPCControlsCheckBox.UpdateDataTypes.SByteInteger
-                            Dim ShortInteger As SByte = CType(Value, SByte)
-                            Me.Text = ShortInteger.ToString(m_TextFormatInteger)
+                            Dim SByteInteger As SByte = CType(Value, SByte)
+                            Me.Text = SByteInteger.ToString(m_TextFormatInteger)
                         Case OPCControlsCheckBox.UpdateDataTypes.ByteInteger
-                            Dim ShortInteger As Byte = CType(Value, Byte)
-                            Me.Text = ShortInteger.ToString(m_TextFormatInteger)
+                            Dim ByteInteger As Byte = CType(Value, Byte)
+                            Me.Text = ByteInteger.ToString(m_TextFormatInteger)
                         Case OPCControlsCheckBox.UpdateDataTypes.SingleFloat
                             Dim SingleFloat As Single = CType(Value, Single)
                             ' Single values use the float format, the same as Double.
@@ -1917,15 +1917,15 @@ Imports OPCSystemsInterface.ModuleOPCSystems
                                 m_ForeColorTagV01Value = False
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.SByteInteger
-                            Dim ShortInteger As SByte = CType(Value, SByte)
-                            If ShortInteger <> 0 Then
+                            Dim SByteInteger As SByte = CType(Value, SByte)
+                            If SByteInteger <> 0 Then
                                 m_ForeColorTagV01Value = True
                             Else
                                 m_ForeColorTagV01Value = False
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.ByteInteger
-                            Dim ShortInteger As Byte = CType(Value, Byte)
-                            If ShortInteger <> 0 Then
+                            Dim ByteInteger As Byte = CType(Value, Byte)
+                            If ByteInteger <> 0 Then
                                 m_ForeColorTagV01Value = True
                             Else
                                 m_ForeColorTagV01Value = False
@@ -2018,15 +2018,15 @@ Imports OPCSystemsInterface.ModuleOPCSystems
                                 m_ForeColorTagV02Value = False
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.SByteInteger
-                            Dim ShortInteger As SByte = CType(Value, SByte)
-                            If ShortInteger <> 0 Then
+                            Dim SByteInteger As SByte = CType(Value, SByte)
+                            If SByteInteger <> 0 Then
                                 m_ForeColorTagV02Value = True
                             Else
                                 m_ForeColorTagV02Value = False
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.ByteInteger
-                            Dim ShortInteger As Byte = CType(Value, Byte)
-                            If ShortInteger <> 0 Then
+                            Dim ByteInteger As Byte = CType(Value, Byte)
+                            If ByteInteger <> 0 Then
                                 m_ForeColorTagV02Value = True
                             Else
                                 m_ForeColorTagV02Value = False
@@ -2118,15 +2118,15 @@ Imports OPCSystemsInterface.ModuleOPCSystems
                                 m_ForeColorTagV03Value = False
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.SByteInteger
-                            Dim ShortInteger As SByte = CType(Value, SByte)
-                            If ShortInteger <> 0 Then
+                            Dim SByteInteger As SByte = CType(Value, SByte)
+                            If SByteInteger <> 0 Then
                                 m_ForeColorTagV03Value = True
                             Else
                                 m_ForeColorTagV03Value = False
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.ByteInteger
-                            Dim ShortInteger As Byte = CType(Value, Byte)
-                            If ShortInteger <> 0 Then
+                            Dim ByteInteger As Byte = CType(Value, Byte)
+                            If ByteInteger <> 0 Then
                                 m_ForeColorTagV03Value = True
                             Else
                                 m_ForeColorTagV03Value = False
@@ -2216,15 +2216,15 @@ Imports OPCSystemsInterface.ModuleOPCSystems
                                 m_ForeColorTagV04Value = False
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.SByteInteger
-                            Dim ShortInteger As SByte = CType(Value, SByte)
-                            If ShortInteger <> 0 Then
+                            Dim SByteInteger As SByte = CType(Value, SByte)
+                            If SByteInteger <> 0 Then
                                 m_ForeColorTagV04Value = True
                             Else
                                 m_ForeColorTagV04Value = False
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.ByteInteger
-                            Dim ShortInteger As Byte = CType(Value, Byte)
-                            If ShortInteger <> 0 Then
+                            Dim ByteInteger As Byte = CType(Value, Byte)
+                            If ByteInteger <> 0 Then
                                 m_ForeColorTagV04Value = True
                             Else
                                 m_ForeColorTagV04Value = False
@@ -2314,15 +2314,15 @@ Imports OPCSystemsInterface.ModuleOPCSystems
                                 m_ForeColorTagV05Value = False
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.SByteInteger
-                            Dim ShortInteger As SByte = CType(Value, SByte)
-                            If ShortInteger <> 0 Then
+                            Dim SByteInteger As SByte = CType(Value, SByte)
+                            If SByteInteger <> 0 Then
                                 m_ForeColorTagV05Value = True
                             Else
                                 m_ForeColorTagV05Value = False
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.ByteInteger
-                            Dim ShortInteger As Byte = CType(Value, Byte)
-                            If ShortInteger <> 0 Then
+                            Dim ByteInteger As Byte = CType(Value, Byte)
+                            If ByteInteger <> 0 Then
                                 m_ForeColorTagV05Value = True
                             Else
                                 m_ForeColorTagV05Value = False
@@ -2508,15 +2508,15 @@ Imports OPCSystemsInterface.ModuleOPCSystems
                                 m_BackgroundTagV01Value = False
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.SByteInteger
-                            Dim ShortInteger As SByte = CType(Value, SByte)
-                            If ShortInteger <> 0 Then
+                            Dim SByteInteger As SByte = CType(Value, SByte)
+                            If SByteInteger <> 0 Then
                                 m_BackgroundTagV01Value = True
                             Else
                                 m_BackgroundTagV01Value = False
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.ByteInteger
-                            Dim ShortInteger As Byte = CType(Value, Byte)
-                            If ShortInteger <> 0 Then
+                            Dim ByteInteger As Byte = CType(Value, Byte)
+                            If ByteInteger <> 0 Then
                                 m_BackgroundTagV01Value = True
                             Else
                                 m_BackgroundTagV01Value = False
@@ -2607,15 +2607,15 @@ Imports OPCSystemsInterface.ModuleOPCSystems
                                 m_BackgroundTagV02Value = False
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.SByteInteger
-                            Dim ShortInteger As SByte = CType(Value, SByte)
-                            If ShortInteger <> 0 Then
+                            Dim SByteInteger As SByte = CType(Value, SByte)
+                            If SByteInteger <> 0 Then
                                 m_BackgroundTagV02Value = True
                             Else
                                 m_BackgroundTagV02Value = False
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.ByteInteger
-                            Dim ShortInteger As Byte = CType(Value, Byte)
-                            If ShortInteger <> 0 Then
+                            Dim ByteInteger As Byte = CType(Value, Byte)
+                            If ByteInteger <> 0 Then
                                 m_BackgroundTagV02Value = True
                             Else
                                 m_BackgroundTagV02Value = False
@@ -2705,15 +2705,15 @@ Imports OPCSystemsInterface.ModuleOPCSystems
                                 m_BackgroundTagV03Value = False
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.SByteInteger
-                            Dim ShortInteger As SByte = CType(Value, SByte)
-                            If ShortInteger <> 0 Then
+                            Dim SByteInteger As SByte = CType(Value, SByte)
+                            If SByteInteger <> 0 Then
                                 m_BackgroundTagV03Value = True
                             Else
                                 m_BackgroundTagV03Value = False
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.ByteInteger
-                            Dim ShortInteger As Byte = CType(Value, Byte)
-                            If ShortInteger <> 0 Then
+                            Dim ByteInteger As Byte = CType(Value, Byte)
+                            If ByteInteger <> 0 Then
                                 m_BackgroundTagV03Value = True
                             Else
                                 m_BackgroundTagV03Value = False
@@ -2803,15 +2803,15 @@ Imports OPCSystemsInterface.ModuleOPCSystems
                                 m_BackgroundTagV04Value = False
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.SByteInteger
-                            Dim ShortInteger As SByte = CType(Value, SByte)
-                            If ShortInteger <> 0 Then
+                            Dim SByteInteger As SByte = CType(Value, SByte)
+                            If SByteInteger <> 0 Then
                                 m_BackgroundTagV04Value = True
                             Else
                                 m_BackgroundTagV04Value = False
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.ByteInteger
-                            Dim ShortInteger As Byte = CType(Value, Byte)
-                            If ShortInteger <> 0 Then
+                            Dim ByteInteger As Byte = CType(Value, Byte)
+                            If ByteInteger <> 0 Then
                                 m_BackgroundTagV04Value = True
                             Else
                                 m_BackgroundTagV04Value = False
@@ -2901,15 +2901,15 @@ Imports OPCSystemsInterface.ModuleOPCSystems
                                 m_BackgroundTagV05Value = False
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.SByteInteger
-                            Dim ShortInteger As SByte = CType(Value, SByte)
-                            If ShortInteger <> 0 Then
+                            Dim SByteInteger As SByte = CType(Value, SByte)
+                            If SByteInteger <> 0 Then
                                 m_BackgroundTagV05Value = True
                             Else
                                 m_BackgroundTagV05Value = False
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.ByteInteger
-                            Dim ShortInteger As Byte = CType(Value, Byte)
-                            If ShortInteger <> 0 Then
+                            Dim ByteInteger As Byte = CType(Value, Byte)
+                            If ByteInteger <> 0 Then
                                 m_BackgroundTagV05Value = True
                             Else
                                 m_BackgroundTagV05Value = False
@@ -3084,15 +3084,15 @@ Imports OPCSystemsInterface.ModuleOPCSystems
                                 Me.Enabled = Not m_EnabledOnTrue
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.SByteInteger
-                            Dim ShortInteger As SByte = CType(Value, SByte)
-                            If ShortInteger <> 0 Then
+                            Dim SByteInteger As SByte = CType(Value, SByte)
+                            If SByteInteger <> 0 Then
                                 Me.Enabled = m_EnabledOnTrue
                             Else
                                 Me.Enabled = Not m_EnabledOnTrue
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.ByteInteger
-                            Dim ShortInteger As Byte = CType(Value, Byte)
-                            If ShortInteger <> 0 Then
+                            Dim ByteInteger As Byte = CType(Value, Byte)
+                            If ByteInteger <> 0 Then
                                 Me.Enabled = m_EnabledOnTrue
                             Else
                                 Me.Enabled = Not m_EnabledOnTrue
@@ -3189,14 +3189,14 @@ Imports OPCSystemsInterface.ModuleOPCSystems
                             NewValue = CType(Int(UShortInteger * m_ImageIndexGain) + m_ImageIndexOffset, Integer)
                             Me.ImageIndex = NewValue
                         Case OPCControlsCheckBox.UpdateDataTypes.SByteInteger
-                            Dim ShortInteger As Double = CType(Value, SByte)
+                            Dim SByteInteger As Double = CType(Value, SByte)
                             Dim NewValue As Integer
-                            NewValue = CType(Int(ShortInteger * m_ImageIndexGain) + m_ImageIndexOffset, Integer)
+                            NewValue = CType(Int(SByteInteger * m_ImageIndexGain) + m_ImageIndexOffset, Integer)
                             Me.ImageIndex = NewValue
                         Case OPCControlsCheckBox.UpdateDataTypes.ByteInteger
-                            Dim ShortInteger As Double = CType(Value, Byte)
+                            Dim ByteInteger As Double = CType(Value, Byte)
                             Dim NewValue As Integer
-                            NewValue = CType(Int(ShortInteger * m_ImageIndexGain) + m_ImageIndexOffset, Integer)
+                            NewValue = CType(Int(ByteInteger * m_ImageIndexGain) + m_ImageIndexOffset, Integer)
                             Me.ImageIndex = NewValue
                         Case OPCControlsCheckBox.UpdateDataTypes.SingleFloat
                             ' The Single is multiplied by a Double gain, so the product and Int
@@ -3281,14 +3281,14 @@ Imports OPCSystemsInterface.ModuleOPCSystems
                             NewValue = CType(Int(UShortInteger * m_Location_X_Gain) + m_Location_X_Offset, Integer)
                             Me.Left = NewValue
                         Case OPCControlsCheckBox.UpdateDataTypes.SByteInteger
-                            Dim ShortInteger As Double = CType(Value, SByte)
+                            Dim SByteInteger As Double = CType(Value, SByte)
                             Dim NewValue As Integer
-                            NewValue = CType(Int(ShortInteger * m_Location_X_Gain) + m_Location_X_Offset, Integer)
+                            NewValue = CType(Int(SByteInteger * m_Location_X_Gain) + m_Location_X_Offset, Integer)
                             Me.Left = NewValue
                         Case OPCControlsCheckBox.UpdateDataTypes.ByteInteger
-                            Dim ShortInteger As Double = CType(Value, Byte)
+                            Dim ByteInteger As Double = CType(Value, Byte)
                             Dim NewValue As Integer
-                            NewValue = CType(Int(ShortInteger * m_Location_X_Gain) + m_Location_X_Offset, Integer)
+                            NewValue = CType(Int(ByteInteger * m_Location_X_Gain) + m_Location_X_Offset, Integer)
                             Me.Left = NewValue
                         Case OPCControlsCheckBox.UpdateDataTypes.SingleFloat
                             Dim SingleFloat As Single = CType(Value, Single)
@@ -3370,14 +3370,14 @@ Imports OPCSystemsInterface.ModuleOPCSystems
                             NewValue = CType(Int(UShortInteger * m_Location_Y_Gain) + m_Location_Y_Offset, Integer)
                             Me.Top = NewValue
                         Case OPCControlsCheckBox.UpdateDataTypes.SByteInteger
-                            Dim ShortInteger As Double = CType(Value, SByte)
+                            Dim SByteInteger As Double = CType(Value, SByte)
                             Dim NewValue As Integer
-                            NewValue = CType(Int(ShortInteger * m_Location_Y_Gain) + m_Location_Y_Offset, Integer)
+                            NewValue = CType(Int(SByteInteger * m_Location_Y_Gain) + m_Location_Y_Offset, Integer)
                             Me.Top = NewValue
                         Case OPCControlsCheckBox.UpdateDataTypes.ByteInteger
-                            Dim ShortInteger As Double = CType(Value, Byte)
+                            Dim ByteInteger As Double = CType(Value, Byte)
                             Dim NewValue As Integer
-                            NewValue = CType(Int(ShortInteger * m_Location_Y_Gain) + m_Location_Y_Offset, Integer)
+                            NewValue = CType(Int(ByteInteger * m_Location_Y_Gain) + m_Location_Y_Offset, Integer)
                             Me.Top = NewValue
                         Case OPCControlsCheckBox.UpdateDataTypes.SingleFloat
                             Dim SingleFloat As Single = CType(Value, Single)
@@ -3458,14 +3458,14 @@ Imports OPCSystemsInterface.ModuleOPCSystems
                             NewValue = CType(Int(UShortInteger * m_Size_Width_Gain) + m_Size_Width_Offset, Integer)
                             Me.Width = NewValue
                         Case OPCControlsCheckBox.UpdateDataTypes.SByteInteger
-                            Dim ShortInteger As Double = CType(Value, SByte)
+                            Dim SByteInteger As Double = CType(Value, SByte)
                             Dim NewValue As Integer
-                            NewValue = CType(Int(ShortInteger * m_Size_Width_Gain) + m_Size_Width_Offset, Integer)
+                            NewValue = CType(Int(SByteInteger * m_Size_Width_Gain) + m_Size_Width_Offset, Integer)
                             Me.Width = NewValue
                         Case OPCControlsCheckBox.UpdateDataTypes.ByteInteger
-                            Dim ShortInteger As Double = CType(Value, Byte)
+                            Dim ByteInteger As Double = CType(Value, Byte)
                             Dim NewValue As Integer
-                            NewValue = CType(Int(ShortInteger * m_Size_Width_Gain) + m_Size_Width_Offset, Integer)
+                            NewValue = CType(Int(ByteInteger * m_Size_Width_Gain) + m_Size_Width_Offset, Integer)
                             Me.Width = NewValue
                         Case OPCControlsCheckBox.UpdateDataTypes.SingleFloat
                             Dim SingleFloat As Single = CType(Value, Single)
@@ -3546,14 +3546,14 @@ Imports OPCSystemsInterface.ModuleOPCSystems
                             NewValue = CType(Int(UShortInteger * m_Size_Height_Gain) + m_Size_Height_Offset, Integer)
                             Me.Height = NewValue
                         Case OPCControlsCheckBox.UpdateDataTypes.SByteInteger
-                            Dim ShortInteger As Double = CType(Value, SByte)
+                            Dim SByteInteger As Double = CType(Value, SByte)
                             Dim NewValue As Integer
-                            NewValue = CType(Int(ShortInteger * m_Size_Height_Gain) + m_Size_Height_Offset, Integer)
+                            NewValue = CType(Int(SByteInteger * m_Size_Height_Gain) + m_Size_Height_Offset, Integer)
                             Me.Height = NewValue
                         Case OPCControlsCheckBox.UpdateDataTypes.ByteInteger
-                            Dim ShortInteger As Double = CType(Value, Byte)
+                            Dim ByteInteger As Double = CType(Value, Byte)
                             Dim NewValue As Integer
-                            NewValue = CType(Int(ShortInteger * m_Size_Height_Gain) + m_Size_Height_Offset, Integer)
+                            NewValue = CType(Int(ByteInteger * m_Size_Height_Gain) + m_Size_Height_Offset, Integer)
                             Me.Height = NewValue
                         Case OPCControlsCheckBox.UpdateDataTypes.SingleFloat
                             Dim SingleFloat As Single = CType(Value, Single)
@@ -3617,11 +3617,11 @@ Imports OPCSystemsInterface.ModuleOPCSystems
                             Dim UShortInteger As UShort = CType(Value, UShort)
                             Me.Tag = UShortInteger.ToString(m_TagFormatInteger)
                         Case OPCControlsCheckBox.UpdateDataTypes.SByteInteger
-                            Dim ShortInteger As SByte = CType(Value, SByte)
-                            Me.Tag = ShortInteger.ToString(m_TagFormatInteger)
+                            Dim SByteInteger As SByte = CType(Value, SByte)
+                            Me.Tag = SByteInteger.ToString(m_TagFormatInteger)
                         Case OPCControlsCheckBox.UpdateDataTypes.ByteInteger
-                            Dim ShortInteger As Byte = CType(Value, Byte)
-                            Me.Tag = ShortInteger.ToString(m_TagFormatInteger)
+                            Dim ByteInteger As Byte = CType(Value, Byte)
+                            Me.Tag = ByteInteger.ToString(m_TagFormatInteger)
                         Case OPCControlsCheckBox.UpdateDataTypes.SingleFloat
                             Dim SingleFloat As Single = CType(Value, Single)
                             Me.Tag = SingleFloat.ToString(m_TagFormatFloat)
@@ -3704,15 +3704,15 @@ Imports OPCSystemsInterface.ModuleOPCSystems
                                 Me.Visible = Not m_VisibleOnTrue
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.SByteInteger
-                            Dim ShortInteger As SByte = CType(Value, SByte)
-                            If ShortInteger <> 0 Then
+                            Dim SByteInteger As SByte = CType(Value, SByte)
+                            If SByteInteger <> 0 Then
                                 Me.Visible = m_VisibleOnTrue
                             Else
                                 Me.Visible = Not m_VisibleOnTrue
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.ByteInteger
-                            Dim ShortInteger As Byte = CType(Value, Byte)
-                            If ShortInteger <> 0 Then
+                            Dim ByteInteger As Byte = CType(Value, Byte)
+                            If ByteInteger <> 0 Then
                                 Me.Visible = m_VisibleOnTrue
                             Else
                                 Me.Visible = Not m_VisibleOnTrue
@@ -3808,15 +3808,15 @@ Imports OPCSystemsInterface.ModuleOPCSystems
                                 Me.Checked = Not m_CheckedOnTrue
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.SByteInteger
-                            Dim ShortInteger As SByte = CType(Value, SByte)
-                            If ShortInteger <> 0 Then
+                            Dim SByteInteger As SByte = CType(Value, SByte)
+                            If SByteInteger <> 0 Then
                                 Me.Checked = m_CheckedOnTrue
                             Else
                                 Me.Checked = Not m_CheckedOnTrue
                             End If
                         Case OPCControlsCheckBox.UpdateDataTypes.ByteInteger
-                            Dim ShortInteger As Byte = CType(Value, Byte)
-                            If ShortInteger <> 0 Then
+                            Dim ByteInteger As Byte = CType(Value, Byte)
+                            If ByteInteger <> 0 Then
                                 Me.Checked = m_CheckedOnTrue
                             Else
                                 Me.Checked = Not m_CheckedOnTrue
