@@ -1778,15 +1778,15 @@ Public Class OPCControlsButton
             End If
         End If
 
-        ' SomethingUpdated covers the five BackColor slots and ColorsUpdated the five ForeColor
+        ' BackColorUpdated covers the five BackColor slots and ForeColorUpdated the five ForeColor
         ' slots. Each cascade is recomputed only when this update matched one of its own paths.
-        Dim SomethingUpdated, ColorsUpdated As Boolean
-        SomethingUpdated = False
+        Dim BackColorUpdated, ForeColorUpdated As Boolean
+        BackColorUpdated = False
         ' Each matching slot records its last truth value and its quality in fields. A number is
         ' true when non-zero, a string when non-empty, a Boolean as is. The same path may sit in
         ' several slots, and every matching block runs for this one update.
         If m_BackColorTagPath = FullTagPath Then
-            SomethingUpdated = True
+            BackColorUpdated = True
             If Quality Then
                 m_BackgroundTagV01Quality = True
                 Try
@@ -1878,7 +1878,7 @@ Public Class OPCControlsButton
         End If
         ' Slot 2 state, kept by the same rules as slot 1.
         If m_BackColorV02TagPath = FullTagPath Then
-            SomethingUpdated = True
+            BackColorUpdated = True
             If Quality Then
                 m_BackgroundTagV02Quality = True
                 Try
@@ -1966,7 +1966,7 @@ Public Class OPCControlsButton
 
         ' Slot 3 state, kept by the same rules as slot 1.
         If m_BackColorV03TagPath = FullTagPath Then
-            SomethingUpdated = True
+            BackColorUpdated = True
             If Quality Then
                 m_BackgroundTagV03Quality = True
                 Try
@@ -2054,7 +2054,7 @@ Public Class OPCControlsButton
 
         ' Slot 4 state, kept by the same rules as slot 1.
         If m_BackColorV04TagPath = FullTagPath Then
-            SomethingUpdated = True
+            BackColorUpdated = True
             If Quality Then
                 m_BackgroundTagV04Quality = True
                 Try
@@ -2142,7 +2142,7 @@ Public Class OPCControlsButton
 
         ' Slot 5 state, kept by the same rules as slot 1.
         If m_BackColorV05TagPath = FullTagPath Then
-            SomethingUpdated = True
+            BackColorUpdated = True
             If Quality Then
                 m_BackgroundTagV05Quality = True
                 Try
@@ -2233,7 +2233,7 @@ Public Class OPCControlsButton
         ' lower slot is true. The first good true slot gives its own colour. If neither occurs,
         ' the False colour applies. Example: slot 1 good and false, slot 2 bad, slot 3 true gives
         ' the bad-quality colour. With slot 2 blank instead, it gives BackColorV03OPCSystemsTrue.
-        If SomethingUpdated Then
+        If BackColorUpdated Then
             Dim IsTrue, IsTrueV02, IsTrueV03, IsTrueV04, IsTrueV05 As Boolean
             IsTrue = False
             IsTrueV02 = False
@@ -2432,9 +2432,9 @@ Public Class OPCControlsButton
         End If
 
         ' ForeColor slots follow the same state rules as the BackColor slots above.
-        ColorsUpdated = False
+        ForeColorUpdated = False
         If m_ForeColorTagPath = FullTagPath Then
-            ColorsUpdated = True
+            ForeColorUpdated = True
             If Quality Then
                 m_ForeColorTagV01Quality = True
                 Try
@@ -2522,7 +2522,7 @@ Public Class OPCControlsButton
 
         ' ForeColor slot 2 state, same rules as slot 1.
         If m_ForeColorV02TagPath = FullTagPath Then
-            ColorsUpdated = True
+            ForeColorUpdated = True
             If Quality Then
                 m_ForeColorTagV02Quality = True
                 Try
@@ -2610,7 +2610,7 @@ Public Class OPCControlsButton
 
         ' ForeColor slot 3 state, same rules as slot 1.
         If m_ForeColorV03TagPath = FullTagPath Then
-            ColorsUpdated = True
+            ForeColorUpdated = True
             If Quality Then
                 m_ForeColorTagV03Quality = True
                 Try
@@ -2698,7 +2698,7 @@ Public Class OPCControlsButton
 
         ' ForeColor slot 4 state, same rules as slot 1.
         If m_ForeColorV04TagPath = FullTagPath Then
-            ColorsUpdated = True
+            ForeColorUpdated = True
             If Quality Then
                 m_ForeColorTagV04Quality = True
                 Try
@@ -2786,7 +2786,7 @@ Public Class OPCControlsButton
 
         ' ForeColor slot 5 state, same rules as slot 1.
         If m_ForeColorV05TagPath = FullTagPath Then
-            ColorsUpdated = True
+            ForeColorUpdated = True
             If Quality Then
                 m_ForeColorTagV05Quality = True
                 Try
@@ -2874,7 +2874,7 @@ Public Class OPCControlsButton
 
         ' Same cascade as for BackColor, using the ForeColor slots and colours. A configured slot
         ' with no good update yet counts as bad quality and shows the bad-quality fore colour.
-        If ColorsUpdated Then
+        If ForeColorUpdated Then
             Dim IsTrue, IsTrueV02, IsTrueV03, IsTrueV04, IsTrueV05 As Boolean
             IsTrue = False
             IsTrueV02 = False
