@@ -2038,94 +2038,94 @@ Public Property SetValueOperatorEventGroup() As String
                         Case UpdateDataTypes.LongInteger
 
                             'Range Check and Convert
-                            Dim LongIntValue As Integer
+                            Dim NewIndex As Integer
                             ' The conversion to Integer happens before the focus check. A value
                             ' outside Int32 range throws under VB's default overflow checks and
                             ' goes to the Catch even while the control has focus.
-                            LongIntValue = CInt(lLong)
+                            NewIndex = CInt(lLong)
 
                             m_LastIndexDataType = UpdateDataTypes.LongInteger
 
                             If (m_SelectedIndexDisableUpdateWithFocus = False) Or (m_HasFocus = False) Then
-                                SelectedIndex = LongIntValue
+                                SelectedIndex = NewIndex
                             End If
 
                         Case UpdateDataTypes.ULongInteger
 
                             'Range Check and Convert
-                            Dim LongIntValue As Integer
+                            Dim NewIndex As Integer
                             ' UInt64 values above 2,147,483,647 fail the same way as large Int64
                             ' values.
-                            LongIntValue = CInt(ulLong)
+                            NewIndex = CInt(ulLong)
 
                             m_LastIndexDataType = UpdateDataTypes.ULongInteger
 
                             If (m_SelectedIndexDisableUpdateWithFocus = False) Or (m_HasFocus = False) Then
-                                SelectedIndex = LongIntValue
+                                SelectedIndex = NewIndex
                             End If
 
                         Case UpdateDataTypes.UIntegerNumber
 
                             'Range Check and Convert
-                            Dim IntIntValue As Integer
+                            Dim NewIndex As Integer
                             ' UInt32 values above 2,147,483,647 do not fit an Integer and go to
                             ' the Catch.
-                            IntIntValue = CInt(uiInt)
+                            NewIndex = CInt(uiInt)
 
                             m_LastIndexDataType = UpdateDataTypes.UIntegerNumber
 
                             If (m_SelectedIndexDisableUpdateWithFocus = False) Or (m_HasFocus = False) Then
-                                SelectedIndex = IntIntValue
+                                SelectedIndex = NewIndex
                             End If
 
                         Case UpdateDataTypes.ShortInteger
 
                             'Convert
-                            Dim IntIntValue As Integer
+                            Dim NewIndex As Integer
                             ' Int16, UInt16, SByte and Byte always fit in an Integer. Only the
                             ' SelectedIndex range check can fail for them.
-                            IntIntValue = CInt(iShort)
+                            NewIndex = CInt(iShort)
 
                             m_LastIndexDataType = UpdateDataTypes.ShortInteger
 
                             If (m_SelectedIndexDisableUpdateWithFocus = False) Or (m_HasFocus = False) Then
-                                SelectedIndex = IntIntValue
+                                SelectedIndex = NewIndex
                             End If
 
                         Case UpdateDataTypes.UShortInteger
 
                             'Convert
-                            Dim IntIntValue As Integer
-                            IntIntValue = CInt(uiShort)
+                            Dim NewIndex As Integer
+                            NewIndex = CInt(uiShort)
 
                             m_LastIndexDataType = UpdateDataTypes.UShortInteger
 
                             If (m_SelectedIndexDisableUpdateWithFocus = False) Or (m_HasFocus = False) Then
-                                SelectedIndex = IntIntValue
+                                SelectedIndex = NewIndex
                             End If
 
                         Case UpdateDataTypes.SByteInteger
 
                             'Convert
-                            Dim IntIntValue As Integer
-                            IntIntValue = CInt(sbSByte)
+                            Dim NewIndex As Integer
+                            NewIndex = CInt(sbSByte)
 
                             m_LastIndexDataType = UpdateDataTypes.SByteInteger
 
                             If (m_SelectedIndexDisableUpdateWithFocus = False) Or (m_HasFocus = False) Then
-                                SelectedIndex = IntIntValue
+                                SelectedIndex = NewIndex
                             End If
 
                         Case UpdateDataTypes.ByteInteger
 
                             'Convert
-                            Dim IntIntValue As Integer
-                            IntIntValue = CInt(bByte)
+                            Dim NewIndex As Integer
+                            NewIndex = CInt(bByte)
 
                             m_LastIndexDataType = UpdateDataTypes.ByteInteger
 
                             If (m_SelectedIndexDisableUpdateWithFocus = False) Or (m_HasFocus = False) Then
-                                SelectedIndex = IntIntValue
+                                SelectedIndex = NewIndex
                             End If
 
                         Case UpdateDataTypes.SingleFloat
@@ -2133,12 +2133,12 @@ Public Property SetValueOperatorEventGroup() As String
                             m_LastIndexDataType = UpdateDataTypes.SingleFloat
 
                             'Convert
-                            Dim IntIntValue As Integer
+                            Dim NewIndex As Integer
                             ' Single rounds half to even like Double: 3.5 selects index 4.
-                            IntIntValue = CInt(sSingle)
+                            NewIndex = CInt(sSingle)
 
                             If (m_SelectedIndexDisableUpdateWithFocus = False) Or (m_HasFocus = False) Then
-                                SelectedIndex = IntIntValue
+                                SelectedIndex = NewIndex
                             End If
 
                     End Select
@@ -4797,7 +4797,7 @@ Public Property SetValueOperatorEventGroup() As String
                     Case UpdateDataTypes.LogicalDiscrete
                         ' Index 0 and -1 (no selection) write False. Any higher index writes True,
                         ' mirroring the 0/1 mapping used when reading.
-                        If CInt(SelectedIndex) > 0 Then
+                        If SelectedIndex > 0 Then
                             Dim bValue As Boolean = True
                             oValue = bValue
                         Else
