@@ -1172,9 +1172,9 @@ Partial Public Class OPCControlsTrackBar
 
     Private Sub SetFinalValues(ByVal FullTagPath As String, ByVal Value As Object, ByVal Quality As Boolean, ByVal TimeStamp As DateTime)
         Dim LocalValueDataType As UpdateDataTypes
-        Dim LocalValueValueDoubleFloat As Boolean
+        Dim LocalValueValueLogicalDiscrete As Boolean
         Dim LocalValueValueByteInteger As Byte
-        Dim LocalValueValueDoubleFloatN As Double
+        Dim LocalValueValueDoubleFloat As Double
         Dim LocalValueValueShortInteger As Short
         Dim LocalValueValueIntegerNumber As Integer
         Dim LocalValueValueLongInteger As Long
@@ -1198,15 +1198,13 @@ Partial Public Class OPCControlsTrackBar
                 LocalValueDataType = UpdateDataTypes.DoubleFloat
                 ' Assigning an Object to a typed local like this is a late-bound conversion. It
                 ' compiles only with Option Strict Off.
-                LocalValueValueDoubleFloatN = Value
+                LocalValueValueDoubleFloat = Value
             ElseIf Value.GetType Is GetType(Integer) Then
                 LocalValueDataType = UpdateDataTypes.IntegerNumber
                 LocalValueValueIntegerNumber = Value
             ElseIf Value.GetType Is GetType(Boolean) Then
                 LocalValueDataType = UpdateDataTypes.LogicalDiscrete
-                ' The Boolean is stored in LocalValueValueDoubleFloat, which is declared As
-                ' Boolean. Every LogicalDiscrete branch below reads this variable.
-                LocalValueValueDoubleFloat = Value
+                LocalValueValueLogicalDiscrete = Value
             ElseIf Value.GetType Is GetType(String) Then
                 LocalValueDataType = UpdateDataTypes.TextString
                 LocalValueValueTextString = Value
@@ -1268,7 +1266,7 @@ Partial Public Class OPCControlsTrackBar
                             ' OverflowException. A result outside Minimum..Maximum makes the Value
                             ' setter throw ArgumentOutOfRangeException. Both are caught below and
                             ' show the bad-quality value instead.
-                            ValueValue = LocalValueValueDoubleFloatN
+                            ValueValue = LocalValueValueDoubleFloat
                             ' An incoming value is applied unless both
                             ' ValueOPCSystemsDisableUpdateWithFocus is on and the control has
                             ' focus. This keeps a live update from pulling the thumb away while
@@ -1285,7 +1283,7 @@ Partial Public Class OPCControlsTrackBar
                             End If
                         Case UpdateDataTypes.LogicalDiscrete
                             m_LastValueDataType = UpdateDataTypes.LogicalDiscrete
-                            If LocalValueValueDoubleFloat Then
+                            If LocalValueValueLogicalDiscrete Then
                                 ValueValue = CType(1, Integer)
                             Else
                                 ValueValue = CType(0, Integer)
@@ -1392,13 +1390,13 @@ Partial Public Class OPCControlsTrackBar
                     Dim IntValue As Integer
                     Select Case LocalValueDataType
                         Case UpdateDataTypes.DoubleFloat
-                            IntValue = CType(LocalValueValueDoubleFloatN, Integer)
+                            IntValue = CType(LocalValueValueDoubleFloat, Integer)
                             Maximum = IntValue
                         Case UpdateDataTypes.IntegerNumber
                             IntValue = CType(LocalValueValueIntegerNumber, Integer)
                             Maximum = IntValue
                         Case UpdateDataTypes.LogicalDiscrete
-                            If LocalValueValueDoubleFloat Then
+                            If LocalValueValueLogicalDiscrete Then
                                 IntValue = CType(1, Integer)
                             Else
                                 IntValue = CType(0, Integer)
@@ -1457,13 +1455,13 @@ Partial Public Class OPCControlsTrackBar
                     Dim IntValue As Integer
                     Select Case LocalValueDataType
                         Case UpdateDataTypes.DoubleFloat
-                            IntValue = CType(LocalValueValueDoubleFloatN, Integer)
+                            IntValue = CType(LocalValueValueDoubleFloat, Integer)
                             Minimum = IntValue
                         Case UpdateDataTypes.IntegerNumber
                             IntValue = CType(LocalValueValueIntegerNumber, Integer)
                             Minimum = IntValue
                         Case UpdateDataTypes.LogicalDiscrete
-                            If LocalValueValueDoubleFloat Then
+                            If LocalValueValueLogicalDiscrete Then
                                 IntValue = CType(1, Integer)
                             Else
                                 IntValue = CType(0, Integer)
@@ -1532,11 +1530,11 @@ Partial Public Class OPCControlsTrackBar
                                 ' This uses a .NET custom numeric format with the current
                                 ' culture's decimal separator. Example: 12.34567 with "0.000"
                                 ' gives "12.346".
-                                Text = LocalValueValueDoubleFloatN.ToString(m_TextFormatFloat)
+                                Text = LocalValueValueDoubleFloat.ToString(m_TextFormatFloat)
                             Case UpdateDataTypes.IntegerNumber
                                 Text = LocalValueValueIntegerNumber.ToString(m_TextFormatInteger)
                             Case UpdateDataTypes.LogicalDiscrete
-                                If LocalValueValueDoubleFloat Then
+                                If LocalValueValueLogicalDiscrete Then
                                     Text = m_TextFormatBooleanTrue
                                 Else
                                     Text = m_TextFormatBooleanFalse
@@ -1594,7 +1592,7 @@ Partial Public Class OPCControlsTrackBar
                             ' True. For String, VB treats Nothing and "" as equal, so only a
                             ' non-empty string counts as True. Examples: 0.0 gives False, -3 gives
                             ' True, "off" gives True.
-                            If (LocalValueValueDoubleFloatN <> Nothing) Then
+                            If (LocalValueValueDoubleFloat <> Nothing) Then
                                 m_BackgroundTagV01Value = True
                             Else
                                 m_BackgroundTagV01Value = False
@@ -1606,7 +1604,7 @@ Partial Public Class OPCControlsTrackBar
                                 m_BackgroundTagV01Value = False
                             End If
                         Case UpdateDataTypes.LogicalDiscrete
-                            If (LocalValueValueDoubleFloat <> Nothing) Then
+                            If (LocalValueValueLogicalDiscrete <> Nothing) Then
                                 m_BackgroundTagV01Value = True
                             Else
                                 m_BackgroundTagV01Value = False
@@ -1683,7 +1681,7 @@ Partial Public Class OPCControlsTrackBar
                 Try
                     Select Case LocalValueDataType
                         Case UpdateDataTypes.DoubleFloat
-                            If (LocalValueValueDoubleFloatN <> Nothing) Then
+                            If (LocalValueValueDoubleFloat <> Nothing) Then
                                 m_BackgroundTagV02Value = True
                             Else
                                 m_BackgroundTagV02Value = False
@@ -1695,7 +1693,7 @@ Partial Public Class OPCControlsTrackBar
                                 m_BackgroundTagV02Value = False
                             End If
                         Case UpdateDataTypes.LogicalDiscrete
-                            If (LocalValueValueDoubleFloat <> Nothing) Then
+                            If (LocalValueValueLogicalDiscrete <> Nothing) Then
                                 m_BackgroundTagV02Value = True
                             Else
                                 m_BackgroundTagV02Value = False
@@ -1771,7 +1769,7 @@ Partial Public Class OPCControlsTrackBar
                 Try
                     Select Case LocalValueDataType
                         Case UpdateDataTypes.DoubleFloat
-                            If (LocalValueValueDoubleFloatN <> Nothing) Then
+                            If (LocalValueValueDoubleFloat <> Nothing) Then
                                 m_BackgroundTagV03Value = True
                             Else
                                 m_BackgroundTagV03Value = False
@@ -1783,7 +1781,7 @@ Partial Public Class OPCControlsTrackBar
                                 m_BackgroundTagV03Value = False
                             End If
                         Case UpdateDataTypes.LogicalDiscrete
-                            If (LocalValueValueDoubleFloat <> Nothing) Then
+                            If (LocalValueValueLogicalDiscrete <> Nothing) Then
                                 m_BackgroundTagV03Value = True
                             Else
                                 m_BackgroundTagV03Value = False
@@ -1859,7 +1857,7 @@ Partial Public Class OPCControlsTrackBar
                 Try
                     Select Case LocalValueDataType
                         Case UpdateDataTypes.DoubleFloat
-                            If (LocalValueValueDoubleFloatN <> Nothing) Then
+                            If (LocalValueValueDoubleFloat <> Nothing) Then
                                 m_BackgroundTagV04Value = True
                             Else
                                 m_BackgroundTagV04Value = False
@@ -1871,7 +1869,7 @@ Partial Public Class OPCControlsTrackBar
                                 m_BackgroundTagV04Value = False
                             End If
                         Case UpdateDataTypes.LogicalDiscrete
-                            If (LocalValueValueDoubleFloat <> Nothing) Then
+                            If (LocalValueValueLogicalDiscrete <> Nothing) Then
                                 m_BackgroundTagV04Value = True
                             Else
                                 m_BackgroundTagV04Value = False
@@ -1947,7 +1945,7 @@ Partial Public Class OPCControlsTrackBar
                 Try
                     Select Case LocalValueDataType
                         Case UpdateDataTypes.DoubleFloat
-                            If (LocalValueValueDoubleFloatN <> Nothing) Then
+                            If (LocalValueValueDoubleFloat <> Nothing) Then
                                 m_BackgroundTagV05Value = True
                             Else
                                 m_BackgroundTagV05Value = False
@@ -1959,7 +1957,7 @@ Partial Public Class OPCControlsTrackBar
                                 m_BackgroundTagV05Value = False
                             End If
                         Case UpdateDataTypes.LogicalDiscrete
-                            If (LocalValueValueDoubleFloat <> Nothing) Then
+                            If (LocalValueValueLogicalDiscrete <> Nothing) Then
                                 m_BackgroundTagV05Value = True
                             Else
                                 m_BackgroundTagV05Value = False
@@ -2137,7 +2135,7 @@ Partial Public Class OPCControlsTrackBar
                             ' A non-zero value gives EnabledOPCSystemsOnTrue and zero gives its
                             ' inverse. With OnTrue set to False, a value of 0 enables the control
                             ' and 5 disables it.
-                            If Not (LocalValueValueDoubleFloatN = 0) Then
+                            If Not (LocalValueValueDoubleFloat = 0) Then
                                 Enabled = m_EnabledOnTrue
                             Else
                                 Enabled = Not m_EnabledOnTrue
@@ -2151,7 +2149,7 @@ Partial Public Class OPCControlsTrackBar
                         Case UpdateDataTypes.LogicalDiscrete
                             ' Comparing a Boolean with 0 converts True to -1, so True counts as
                             ' non-zero here.
-                            If Not (LocalValueValueDoubleFloat = 0) Then
+                            If Not (LocalValueValueLogicalDiscrete = 0) Then
                                 Enabled = m_EnabledOnTrue
                             Else
                                 Enabled = Not m_EnabledOnTrue
@@ -2235,14 +2233,14 @@ Partial Public Class OPCControlsTrackBar
                             ' Int gives 25, and adding an offset of 10 gives Left = 35. Int floors
                             ' toward negative infinity, so -2.5 becomes -3. A result beyond the
                             ' Int32 range throws, and the Catch applies the bad-quality position.
-                            IntValue = CType((Int((LocalValueValueDoubleFloatN * m_Location_X_Gain)) + m_Location_X_Offset), Integer)
+                            IntValue = CType((Int((LocalValueValueDoubleFloat * m_Location_X_Gain)) + m_Location_X_Offset), Integer)
                             Left = IntValue
                         Case UpdateDataTypes.IntegerNumber
                             DoubleValue = CType(LocalValueValueIntegerNumber, Double)
                             IntValue = CType((Int((DoubleValue * m_Location_X_Gain)) + m_Location_X_Offset), Integer)
                             Left = IntValue
                         Case UpdateDataTypes.LogicalDiscrete
-                            If LocalValueValueDoubleFloat Then
+                            If LocalValueValueLogicalDiscrete Then
                                 DoubleValue = CType(1, Double)
                             Else
                                 DoubleValue = CType(0, Double)
@@ -2313,14 +2311,14 @@ Partial Public Class OPCControlsTrackBar
                     Dim IntValue As Integer
                     Select Case LocalValueDataType
                         Case UpdateDataTypes.DoubleFloat
-                            IntValue = CType((Int((LocalValueValueDoubleFloatN * m_Location_Y_Gain)) + m_Location_Y_Offset), Integer)
+                            IntValue = CType((Int((LocalValueValueDoubleFloat * m_Location_Y_Gain)) + m_Location_Y_Offset), Integer)
                             Top = IntValue
                         Case UpdateDataTypes.IntegerNumber
                             DoubleValue = CType(LocalValueValueIntegerNumber, Double)
                             IntValue = CType((Int((DoubleValue * m_Location_Y_Gain)) + m_Location_Y_Offset), Integer)
                             Top = IntValue
                         Case UpdateDataTypes.LogicalDiscrete
-                            If LocalValueValueDoubleFloat Then
+                            If LocalValueValueLogicalDiscrete Then
                                 DoubleValue = CType(1, Double)
                             Else
                                 DoubleValue = CType(0, Double)
@@ -2389,14 +2387,14 @@ Partial Public Class OPCControlsTrackBar
                         Case UpdateDataTypes.DoubleFloat
                             ' Width uses the same formula as position. Example: 50 * 1.5 = 75, and
                             ' adding an offset of 20 gives a Width of 95.
-                            IntValue = CType((Int((LocalValueValueDoubleFloatN * m_Size_Width_Gain)) + m_Size_Width_Offset), Integer)
+                            IntValue = CType((Int((LocalValueValueDoubleFloat * m_Size_Width_Gain)) + m_Size_Width_Offset), Integer)
                             Width = IntValue
                         Case UpdateDataTypes.IntegerNumber
                             DoubleValue = CType(LocalValueValueIntegerNumber, Double)
                             IntValue = CType((Int((DoubleValue * m_Size_Width_Gain)) + m_Size_Width_Offset), Integer)
                             Width = IntValue
                         Case UpdateDataTypes.LogicalDiscrete
-                            If LocalValueValueDoubleFloat Then
+                            If LocalValueValueLogicalDiscrete Then
                                 DoubleValue = CType(1, Double)
                             Else
                                 DoubleValue = CType(0, Double)
@@ -2466,14 +2464,14 @@ Partial Public Class OPCControlsTrackBar
                         Case UpdateDataTypes.DoubleFloat
                             ' Height uses the same formula as position. Example: 8 * 2 = 16 with
                             ' offset 0 gives the default height.
-                            IntValue = CType((Int((LocalValueValueDoubleFloatN * m_Size_Height_Gain)) + m_Size_Height_Offset), Integer)
+                            IntValue = CType((Int((LocalValueValueDoubleFloat * m_Size_Height_Gain)) + m_Size_Height_Offset), Integer)
                             Height = IntValue
                         Case UpdateDataTypes.IntegerNumber
                             DoubleValue = CType(LocalValueValueIntegerNumber, Double)
                             IntValue = CType((Int((DoubleValue * m_Size_Height_Gain)) + m_Size_Height_Offset), Integer)
                             Height = IntValue
                         Case UpdateDataTypes.LogicalDiscrete
-                            If LocalValueValueDoubleFloat Then
+                            If LocalValueValueLogicalDiscrete Then
                                 DoubleValue = CType(1, Double)
                             Else
                                 DoubleValue = CType(0, Double)
@@ -2547,11 +2545,11 @@ Partial Public Class OPCControlsTrackBar
                     Try
                         Select Case LocalValueDataType
                             Case UpdateDataTypes.DoubleFloat
-                                Tag = CType(LocalValueValueDoubleFloatN.ToString(m_TagFormatFloat), String)
+                                Tag = CType(LocalValueValueDoubleFloat.ToString(m_TagFormatFloat), String)
                             Case UpdateDataTypes.IntegerNumber
                                 Tag = CType(LocalValueValueIntegerNumber.ToString(m_TagFormatInteger), String)
                             Case UpdateDataTypes.LogicalDiscrete
-                                If LocalValueValueDoubleFloat Then
+                                If LocalValueValueLogicalDiscrete Then
                                     Tag = CType((m_TagFormatBooleanTrue), String)
                                 Else
                                     Tag = CType((m_TagFormatBooleanFalse), String)
@@ -2598,7 +2596,7 @@ Partial Public Class OPCControlsTrackBar
                             ' This follows the same non-zero rule as Enabled. With
                             ' VisibleOPCSystemsOnTrue set to False, a value of 0 shows the
                             ' control.
-                            If Not (LocalValueValueDoubleFloatN = 0) Then
+                            If Not (LocalValueValueDoubleFloat = 0) Then
                                 Visible = m_VisibleOnTrue
                             Else
                                 Visible = Not m_VisibleOnTrue
@@ -2610,7 +2608,7 @@ Partial Public Class OPCControlsTrackBar
                                 Visible = Not m_VisibleOnTrue
                             End If
                         Case UpdateDataTypes.LogicalDiscrete
-                            If Not (LocalValueValueDoubleFloat = 0) Then
+                            If Not (LocalValueValueLogicalDiscrete = 0) Then
                                 Visible = m_VisibleOnTrue
                             Else
                                 Visible = Not m_VisibleOnTrue
