@@ -909,7 +909,7 @@ Partial Public Class OPCControlsTrackBar
                 If Not IsDesignerHosted() Then
                     ' The fallback text stays in Tag until the first update for the new path
                     ' arrives.
-                    Tag = CType(m_TagBadQualityText, String)
+                    Tag = m_TagBadQualityText
                 End If
             End If
             m_TagTagPath = Value
@@ -1277,16 +1277,16 @@ Partial Public Class OPCControlsTrackBar
                             End If
                         Case UpdateDataTypes.IntegerNumber
                             m_LastValueDataType = UpdateDataTypes.IntegerNumber
-                            ValueValue = CType(LocalValueValueIntegerNumber, Integer)
+                            ValueValue = LocalValueValueIntegerNumber
                             If (Not m_ValueDisableUpdateWithFocus) Or (Not m_HasFocus) Then
                                 Me.Value = ValueValue
                             End If
                         Case UpdateDataTypes.LogicalDiscrete
                             m_LastValueDataType = UpdateDataTypes.LogicalDiscrete
                             If LocalValueValueLogicalDiscrete Then
-                                ValueValue = CType(1, Integer)
+                                ValueValue = 1
                             Else
-                                ValueValue = CType(0, Integer)
+                                ValueValue = 0
                             End If
                             If (Not m_ValueDisableUpdateWithFocus) Or (Not m_HasFocus) Then
                                 Me.Value = ValueValue
@@ -1300,9 +1300,9 @@ Partial Public Class OPCControlsTrackBar
                             If IsNumeric(LocalValueValueTextString) = True Then
                                 ValueValue = Convert.ToInt32(LocalValueValueTextString)
                             ElseIf Not LocalValueValueTextString = "" Then
-                                ValueValue = CType(1, Integer)
+                                ValueValue = 1
                             Else
-                                ValueValue = CType(0, Integer)
+                                ValueValue = 0
                             End If
                             If (Not m_ValueDisableUpdateWithFocus) Or (Not m_HasFocus) Then
                                 Me.Value = ValueValue
@@ -1393,22 +1393,22 @@ Partial Public Class OPCControlsTrackBar
                             IntValue = CType(LocalValueValueDoubleFloat, Integer)
                             Maximum = IntValue
                         Case UpdateDataTypes.IntegerNumber
-                            IntValue = CType(LocalValueValueIntegerNumber, Integer)
+                            IntValue = LocalValueValueIntegerNumber
                             Maximum = IntValue
                         Case UpdateDataTypes.LogicalDiscrete
                             If LocalValueValueLogicalDiscrete Then
-                                IntValue = CType(1, Integer)
+                                IntValue = 1
                             Else
-                                IntValue = CType(0, Integer)
+                                IntValue = 0
                             End If
                             Maximum = IntValue
                         Case UpdateDataTypes.TextString
                             If IsNumeric(LocalValueValueTextString) = True Then
                                 IntValue = Convert.ToInt32(LocalValueValueTextString)
                             ElseIf Not LocalValueValueTextString = "" Then
-                                IntValue = CType(1, Integer)
+                                IntValue = 1
                             Else
-                                IntValue = CType(0, Integer)
+                                IntValue = 0
                             End If
                             Maximum = IntValue
                         Case UpdateDataTypes.LongInteger
@@ -1458,22 +1458,22 @@ Partial Public Class OPCControlsTrackBar
                             IntValue = CType(LocalValueValueDoubleFloat, Integer)
                             Minimum = IntValue
                         Case UpdateDataTypes.IntegerNumber
-                            IntValue = CType(LocalValueValueIntegerNumber, Integer)
+                            IntValue = LocalValueValueIntegerNumber
                             Minimum = IntValue
                         Case UpdateDataTypes.LogicalDiscrete
                             If LocalValueValueLogicalDiscrete Then
-                                IntValue = CType(1, Integer)
+                                IntValue = 1
                             Else
-                                IntValue = CType(0, Integer)
+                                IntValue = 0
                             End If
                             Minimum = IntValue
                         Case UpdateDataTypes.TextString
                             If IsNumeric(LocalValueValueTextString) = True Then
                                 IntValue = Convert.ToInt32(LocalValueValueTextString)
                             ElseIf Not LocalValueValueTextString = "" Then
-                                IntValue = CType(1, Integer)
+                                IntValue = 1
                             Else
-                                IntValue = CType(0, Integer)
+                                IntValue = 0
                             End If
                             Minimum = IntValue
                         Case UpdateDataTypes.LongInteger
@@ -2241,9 +2241,9 @@ Partial Public Class OPCControlsTrackBar
                             Left = IntValue
                         Case UpdateDataTypes.LogicalDiscrete
                             If LocalValueValueLogicalDiscrete Then
-                                DoubleValue = CType(1, Double)
+                                DoubleValue = 1
                             Else
-                                DoubleValue = CType(0, Double)
+                                DoubleValue = 0
                             End If
                             IntValue = CType((Int((DoubleValue * m_Location_X_Gain)) + m_Location_X_Offset), Integer)
                             Left = IntValue
@@ -2251,9 +2251,9 @@ Partial Public Class OPCControlsTrackBar
                             If IsNumeric(LocalValueValueTextString) = True Then
                                 DoubleValue = Convert.ToDouble(LocalValueValueTextString)
                             ElseIf Not LocalValueValueTextString = "" Then
-                                DoubleValue = CType(1, Double)
+                                DoubleValue = 1
                             Else
-                                DoubleValue = CType(0, Double)
+                                DoubleValue = 0
                             End If
                             IntValue = CType((Int((DoubleValue * m_Location_X_Gain)) + m_Location_X_Offset), Integer)
                             Left = IntValue
@@ -2319,9 +2319,9 @@ Partial Public Class OPCControlsTrackBar
                             Top = IntValue
                         Case UpdateDataTypes.LogicalDiscrete
                             If LocalValueValueLogicalDiscrete Then
-                                DoubleValue = CType(1, Double)
+                                DoubleValue = 1
                             Else
-                                DoubleValue = CType(0, Double)
+                                DoubleValue = 0
                             End If
                             IntValue = CType((Int((DoubleValue * m_Location_Y_Gain)) + m_Location_Y_Offset), Integer)
                             Top = IntValue
@@ -2329,9 +2329,9 @@ Partial Public Class OPCControlsTrackBar
                             If IsNumeric(LocalValueValueTextString) = True Then
                                 DoubleValue = Convert.ToDouble(LocalValueValueTextString)
                             ElseIf Not LocalValueValueTextString = "" Then
-                                DoubleValue = CType(1, Double)
+                                DoubleValue = 1
                             Else
-                                DoubleValue = CType(0, Double)
+                                DoubleValue = 0
                             End If
                             IntValue = CType((Int((DoubleValue * m_Location_Y_Gain)) + m_Location_Y_Offset), Integer)
                             Top = IntValue
@@ -2395,9 +2395,9 @@ Partial Public Class OPCControlsTrackBar
                             Width = IntValue
                         Case UpdateDataTypes.LogicalDiscrete
                             If LocalValueValueLogicalDiscrete Then
-                                DoubleValue = CType(1, Double)
+                                DoubleValue = 1
                             Else
-                                DoubleValue = CType(0, Double)
+                                DoubleValue = 0
                             End If
                             IntValue = CType((Int((DoubleValue * m_Size_Width_Gain)) + m_Size_Width_Offset), Integer)
                             Width = IntValue
@@ -2405,9 +2405,9 @@ Partial Public Class OPCControlsTrackBar
                             If IsNumeric(LocalValueValueTextString) = True Then
                                 DoubleValue = Convert.ToDouble(LocalValueValueTextString)
                             ElseIf Not LocalValueValueTextString = "" Then
-                                DoubleValue = CType(1, Double)
+                                DoubleValue = 1
                             Else
-                                DoubleValue = CType(0, Double)
+                                DoubleValue = 0
                             End If
                             IntValue = CType((Int((DoubleValue * m_Size_Width_Gain)) + m_Size_Width_Offset), Integer)
                             Width = IntValue
@@ -2472,9 +2472,9 @@ Partial Public Class OPCControlsTrackBar
                             Height = IntValue
                         Case UpdateDataTypes.LogicalDiscrete
                             If LocalValueValueLogicalDiscrete Then
-                                DoubleValue = CType(1, Double)
+                                DoubleValue = 1
                             Else
-                                DoubleValue = CType(0, Double)
+                                DoubleValue = 0
                             End If
                             IntValue = CType((Int((DoubleValue * m_Size_Height_Gain)) + m_Size_Height_Offset), Integer)
                             Height = IntValue
@@ -2482,9 +2482,9 @@ Partial Public Class OPCControlsTrackBar
                             If IsNumeric(LocalValueValueTextString) = True Then
                                 DoubleValue = Convert.ToDouble(LocalValueValueTextString)
                             ElseIf Not LocalValueValueTextString = "" Then
-                                DoubleValue = CType(1, Double)
+                                DoubleValue = 1
                             Else
-                                DoubleValue = CType(0, Double)
+                                DoubleValue = 0
                             End If
                             IntValue = CType((Int((DoubleValue * m_Size_Height_Gain)) + m_Size_Height_Offset), Integer)
                             Height = IntValue
@@ -2536,7 +2536,7 @@ Partial Public Class OPCControlsTrackBar
                 Try
                     ' This mirrors the Text timestamp rule. It applies whatever the quality is,
                     ' and a format failure leaves Tag unchanged.
-                    Tag = CType(TimeStamp.ToString(m_TagShowTimeStampFormat), String)
+                    Tag = TimeStamp.ToString(m_TagShowTimeStampFormat)
                 Catch ecc As Exception
                 End Try
             Else
@@ -2545,43 +2545,43 @@ Partial Public Class OPCControlsTrackBar
                     Try
                         Select Case LocalValueDataType
                             Case UpdateDataTypes.DoubleFloat
-                                Tag = CType(LocalValueValueDoubleFloat.ToString(m_TagFormatFloat), String)
+                                Tag = LocalValueValueDoubleFloat.ToString(m_TagFormatFloat)
                             Case UpdateDataTypes.IntegerNumber
-                                Tag = CType(LocalValueValueIntegerNumber.ToString(m_TagFormatInteger), String)
+                                Tag = LocalValueValueIntegerNumber.ToString(m_TagFormatInteger)
                             Case UpdateDataTypes.LogicalDiscrete
                                 If LocalValueValueLogicalDiscrete Then
-                                    Tag = CType((m_TagFormatBooleanTrue), String)
+                                    Tag = m_TagFormatBooleanTrue
                                 Else
-                                    Tag = CType((m_TagFormatBooleanFalse), String)
+                                    Tag = m_TagFormatBooleanFalse
                                 End If
                             Case UpdateDataTypes.TextString
                                 ' String values are stored in Tag exactly as received. No format
                                 ' property is applied to them here, unlike Text.
-                                Tag = CType(LocalValueValueTextString, String)
+                                Tag = LocalValueValueTextString
                             Case UpdateDataTypes.LongInteger
-                                Tag = CType(LocalValueValueLongInteger.ToString(m_TagFormatInteger), String)
+                                Tag = LocalValueValueLongInteger.ToString(m_TagFormatInteger)
                             Case UpdateDataTypes.ULongInteger
-                                Tag = CType(LocalValueValueULongInteger.ToString(m_TagFormatInteger), String)
+                                Tag = LocalValueValueULongInteger.ToString(m_TagFormatInteger)
                             Case UpdateDataTypes.UIntegerNumber
-                                Tag = CType(LocalValueValueUIntegerNumber.ToString(m_TagFormatInteger), String)
+                                Tag = LocalValueValueUIntegerNumber.ToString(m_TagFormatInteger)
                             Case UpdateDataTypes.ShortInteger
-                                Tag = CType(LocalValueValueShortInteger.ToString(m_TagFormatInteger), String)
+                                Tag = LocalValueValueShortInteger.ToString(m_TagFormatInteger)
                             Case UpdateDataTypes.UShortInteger
-                                Tag = CType(LocalValueValueUShortInteger.ToString(m_TagFormatInteger), String)
+                                Tag = LocalValueValueUShortInteger.ToString(m_TagFormatInteger)
                             Case UpdateDataTypes.SByteInteger
-                                Tag = CType(LocalValueValueSByteInteger.ToString(m_TagFormatInteger), String)
+                                Tag = LocalValueValueSByteInteger.ToString(m_TagFormatInteger)
                             Case UpdateDataTypes.ByteInteger
-                                Tag = CType(LocalValueValueByteInteger.ToString(m_TagFormatInteger), String)
+                                Tag = LocalValueValueByteInteger.ToString(m_TagFormatInteger)
                             Case UpdateDataTypes.SingleFloat
-                                Tag = CType(LocalValueValueSingleFloat.ToString(m_TagFormatFloat), String)
+                                Tag = LocalValueValueSingleFloat.ToString(m_TagFormatFloat)
                         End Select
                     Catch ecc As Exception
                         ' A failed format stores the bad-quality text in Tag.
-                        Tag = CType(m_TagBadQualityText, String)
+                        Tag = m_TagBadQualityText
                     End Try
                 Else
                     'Bad Quality
-                    Tag = CType(m_TagBadQualityText, String)
+                    Tag = m_TagBadQualityText
                 End If
             End If
         End If
@@ -2921,75 +2921,75 @@ Partial Public Class OPCControlsTrackBar
                 Select Case m_LastValueDataType
                     Case UpdateDataTypes.DoubleFloat
                         setvalueDouble = CType(Me.Value, Double)
-                        WriteTagValue = CType(setvalueDouble, Object)
+                        WriteTagValue = setvalueDouble
                         setvaluewriteflag = True
                     Case UpdateDataTypes.IntegerNumber
-                        setvalueInteger = CType(Me.Value, Integer)
-                        WriteTagValue = CType(setvalueInteger, Object)
+                        setvalueInteger = Me.Value
+                        WriteTagValue = setvalueInteger
                         setvaluewriteflag = True
                     Case UpdateDataTypes.LogicalDiscrete
                         ' Only a positive position writes True. Zero and negative positions write
                         ' False.
                         If Me.Value > 0 Then
-                            setvalueBoolean = CType(True, Boolean)
-                            WriteTagValue = CType(setvalueBoolean, Object)
+                            setvalueBoolean = True
+                            WriteTagValue = setvalueBoolean
                             setvaluewriteflag = True
                         Else
-                            setvalueBoolean = CType(False, Boolean)
-                            WriteTagValue = CType(setvalueBoolean, Object)
+                            setvalueBoolean = False
+                            WriteTagValue = setvalueBoolean
                             setvaluewriteflag = True
                         End If
                     Case UpdateDataTypes.TextString
                         ' The position is written as its decimal text. Example: 42 becomes "42".
-                        setvalueString = CType(Me.Value.ToString(), String)
-                        WriteTagValue = CType(setvalueString, Object)
+                        setvalueString = Me.Value.ToString()
+                        WriteTagValue = setvalueString
                         setvaluewriteflag = True
                     Case UpdateDataTypes.LongInteger
                         setvalueLong = CType(Me.Value, Long)
-                        WriteTagValue = CType(setvalueLong, Object)
+                        WriteTagValue = setvalueLong
                         setvaluewriteflag = True
                     Case UpdateDataTypes.ULongInteger
                         ' A negative position cannot convert to ULong and throws
                         ' OverflowException. The empty Catch below swallows it, so nothing is
                         ' written.
                         setvalueULong = CType(Me.Value, ULong)
-                        WriteTagValue = CType(setvalueULong, Object)
+                        WriteTagValue = setvalueULong
                         setvaluewriteflag = True
                     Case UpdateDataTypes.UIntegerNumber
                         ' A negative position cannot convert to UInteger and throws. The result is
                         ' that nothing is written.
                         setvalueUInteger = CType(Me.Value, UInteger)
-                        WriteTagValue = CType(setvalueUInteger, Object)
+                        WriteTagValue = setvalueUInteger
                         setvaluewriteflag = True
                     Case UpdateDataTypes.ShortInteger
                         setvalueShort = CType(Me.Value, Short)
-                        WriteTagValue = CType(setvalueShort, Object)
+                        WriteTagValue = setvalueShort
                         setvaluewriteflag = True
                     Case UpdateDataTypes.UShortInteger
                         ' The position must be 0..65535, or the conversion throws and nothing is
                         ' written.
                         setvalueUShort = CType(Me.Value, UShort)
-                        WriteTagValue = CType(setvalueUShort, Object)
+                        WriteTagValue = setvalueUShort
                         setvaluewriteflag = True
                     Case UpdateDataTypes.SByteInteger
                         ' The position must be -128..127. For example, 200 throws
                         ' OverflowException and nothing is written.
                         setvalueSByte = CType(Me.Value, SByte)
-                        WriteTagValue = CType(setvalueSByte, Object)
+                        WriteTagValue = setvalueSByte
                         setvaluewriteflag = True
                     Case UpdateDataTypes.ByteInteger
                         ' The position must be 0..255. For example, 300 or -1 throws and nothing
                         ' is written.
                         setvalueByte = CType(Me.Value, Byte)
-                        WriteTagValue = CType(setvalueByte, Object)
+                        WriteTagValue = setvalueByte
                         setvaluewriteflag = True
                     Case UpdateDataTypes.SingleFloat
                         setvalueSingle = CType(Me.Value, Single)
-                        WriteTagValue = CType(setvalueSingle, Object)
+                        WriteTagValue = setvalueSingle
                         setvaluewriteflag = True
                     Case Else
                         setvalueDoubleN = CType(Me.Value, Double)
-                        WriteTagValue = CType(setvalueDoubleN, Object)
+                        WriteTagValue = setvalueDoubleN
                         setvaluewriteflag = True
                 End Select
                 If setvaluewriteflag Then
