@@ -574,7 +574,7 @@ Imports OPCSystemsInterface
         Set(ByVal Value As String)
             ' A new path resets Tag to the bad-quality text until data for the new path arrives.
             ' In the designer it is left as it is.
-            If Value <> m_TagTagPath AndAlso Not IsDesignerHosted() Then Tag = CObj(m_TagBadQualityText)
+            If Value <> m_TagTagPath AndAlso Not IsDesignerHosted() Then Tag = m_TagBadQualityText
             m_TagTagPath = Value
             StartRuntime()
         End Set
@@ -905,7 +905,7 @@ Imports OPCSystemsInterface
                     Case UpdateDataTypes.IntegerNumber
                         Text = L_Integer.ToString(m_TextFormatInteger)
                     Case UpdateDataTypes.LogicalDiscrete
-                        If L_Logical = True Then Text = CStr(m_TextFormatBooleanTrue) Else Text = CStr(m_TextFormatBooleanFalse)
+                        If L_Logical = True Then Text = m_TextFormatBooleanTrue Else Text = m_TextFormatBooleanFalse
                     Case UpdateDataTypes.TextString
                         ' The format string is passed to String.Format with the value as {0}, so
                         ' "Level: {0} m" shows "Level: 3 m". Braces that do not parse throw
@@ -1173,7 +1173,7 @@ Imports OPCSystemsInterface
                         Case UpdateDataTypes.IntegerNumber
                             Tag = L_Integer.ToString(m_TagFormatInteger)
                         Case UpdateDataTypes.LogicalDiscrete
-                            If L_Logical = True Then Tag = CObj(m_TagFormatBooleanTrue) Else Tag = CObj(m_TagFormatBooleanFalse)
+                            If L_Logical = True Then Tag = m_TagFormatBooleanTrue Else Tag = m_TagFormatBooleanFalse
                         Case UpdateDataTypes.TextString
                             ' Unlike Text, a string value goes into Tag as it is, with no format
                             ' applied.
@@ -1196,10 +1196,10 @@ Imports OPCSystemsInterface
                             Tag = L_Single.ToString(m_TagFormatFloat)
                     End Select
                 Catch ex As Exception
-                    Tag = CObj(m_TagBadQualityText)
+                    Tag = m_TagBadQualityText
                 End Try
             Else
-                Tag = CObj(m_TagBadQualityText)
+                Tag = m_TagBadQualityText
             End If
         End If
 
@@ -1253,14 +1253,14 @@ Imports OPCSystemsInterface
         Dim Paths() As String = {}
         ' ReDim Preserve Paths(n) makes n + 1 elements, so each line grows the array by one and
         ' writes the new last slot. For example, length 0 becomes length 1 and index 0 is written.
-        If m_TextTagPath <> "" Then ReDim Preserve Paths(Paths.GetLength(0)) : Paths(Paths.GetLength(0) - 1) = CStr(m_TextTagPath)
-        If m_EnabledTagPath <> "" Then ReDim Preserve Paths(Paths.GetLength(0)) : Paths(Paths.GetLength(0) - 1) = CStr(m_EnabledTagPath)
-        If m_Location_X_TagPath <> "" Then ReDim Preserve Paths(Paths.GetLength(0)) : Paths(Paths.GetLength(0) - 1) = CStr(m_Location_X_TagPath)
-        If m_Location_Y_TagPath <> "" Then ReDim Preserve Paths(Paths.GetLength(0)) : Paths(Paths.GetLength(0) - 1) = CStr(m_Location_Y_TagPath)
-        If m_Size_Width_TagPath <> "" Then ReDim Preserve Paths(Paths.GetLength(0)) : Paths(Paths.GetLength(0) - 1) = CStr(m_Size_Width_TagPath)
-        If m_Size_Height_TagPath <> "" Then ReDim Preserve Paths(Paths.GetLength(0)) : Paths(Paths.GetLength(0) - 1) = CStr(m_Size_Height_TagPath)
-        If m_TagTagPath <> "" Then ReDim Preserve Paths(Paths.GetLength(0)) : Paths(Paths.GetLength(0) - 1) = CStr(m_TagTagPath)
-        If m_VisibleTagPath <> "" Then ReDim Preserve Paths(Paths.GetLength(0)) : Paths(Paths.GetLength(0) - 1) = CStr(m_VisibleTagPath)
+        If m_TextTagPath <> "" Then ReDim Preserve Paths(Paths.GetLength(0)) : Paths(Paths.GetLength(0) - 1) = m_TextTagPath
+        If m_EnabledTagPath <> "" Then ReDim Preserve Paths(Paths.GetLength(0)) : Paths(Paths.GetLength(0) - 1) = m_EnabledTagPath
+        If m_Location_X_TagPath <> "" Then ReDim Preserve Paths(Paths.GetLength(0)) : Paths(Paths.GetLength(0) - 1) = m_Location_X_TagPath
+        If m_Location_Y_TagPath <> "" Then ReDim Preserve Paths(Paths.GetLength(0)) : Paths(Paths.GetLength(0) - 1) = m_Location_Y_TagPath
+        If m_Size_Width_TagPath <> "" Then ReDim Preserve Paths(Paths.GetLength(0)) : Paths(Paths.GetLength(0) - 1) = m_Size_Width_TagPath
+        If m_Size_Height_TagPath <> "" Then ReDim Preserve Paths(Paths.GetLength(0)) : Paths(Paths.GetLength(0) - 1) = m_Size_Height_TagPath
+        If m_TagTagPath <> "" Then ReDim Preserve Paths(Paths.GetLength(0)) : Paths(Paths.GetLength(0) - 1) = m_TagTagPath
+        If m_VisibleTagPath <> "" Then ReDim Preserve Paths(Paths.GetLength(0)) : Paths(Paths.GetLength(0) - 1) = m_VisibleTagPath
         Return Paths
     End Function
 End Class
