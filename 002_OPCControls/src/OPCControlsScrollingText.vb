@@ -1529,15 +1529,13 @@ Imports System.Threading
         Dim ValueDouble As Double
         Dim ValueShort As Short
         Dim ValueInteger As Integer
-        ' ValueDecimal is a Long and ValueUDecimal a ULong. System.Decimal values are not
-        ' accepted by the type test below.
-        Dim ValueDecimal As Long
+        Dim ValueLong As Long
         Dim ValueSByte As SByte
         Dim ValueSingle As Single
         Dim ValueString As String
         Dim ValueUShort As UShort
         Dim ValueUInteger As UInteger
-        Dim ValueUDecimal As ULong
+        Dim ValueULong As ULong
 
         ' Pseudo path of the ticker. Processing does not stop here. The same call then runs
         ' through every section below with FullTagPath "SetText", which matches no configured
@@ -1567,10 +1565,10 @@ Imports System.Threading
                 ValueString = CStr(Value)
             ElseIf Value.GetType Is GetType(Long) Then
                 UpdateDataType = UpdateDataTypes.LongInteger
-                ValueDecimal = CLng(Value)
+                ValueLong = CLng(Value)
             ElseIf Value.GetType Is GetType(ULong) Then
                 UpdateDataType = UpdateDataTypes.ULongInteger
-                ValueUDecimal = CULng(Value)
+                ValueULong = CULng(Value)
             ElseIf Value.GetType Is GetType(UInteger) Then
                 UpdateDataType = UpdateDataTypes.UIntegerNumber
                 ValueUInteger = CUInt(Value)
@@ -1625,9 +1623,9 @@ Imports System.Threading
                         Case UpdateDataTypes.TextString
                             m_Messages(arrayIndex) = ValueString
                         Case UpdateDataTypes.LongInteger
-                            m_Messages(arrayIndex) = ValueDecimal.ToString(tagMessage.FormatInteger)
+                            m_Messages(arrayIndex) = ValueLong.ToString(tagMessage.FormatInteger)
                         Case UpdateDataTypes.ULongInteger
-                            m_Messages(arrayIndex) = ValueUDecimal.ToString(tagMessage.FormatInteger)
+                            m_Messages(arrayIndex) = ValueULong.ToString(tagMessage.FormatInteger)
                         Case UpdateDataTypes.UIntegerNumber
                             m_Messages(arrayIndex) = ValueUInteger.ToString(tagMessage.FormatInteger)
                         Case UpdateDataTypes.ShortInteger
@@ -1689,13 +1687,13 @@ Imports System.Threading
                             Me.Enabled = m_EnabledOnTrue
                         End If
                     Case UpdateDataTypes.LongInteger
-                        If ValueDecimal Then
+                        If ValueLong Then
                             Me.Enabled = m_EnabledOnTrue
                         Else
                             Me.Enabled = (Not m_EnabledOnTrue)
                         End If
                     Case UpdateDataTypes.ULongInteger
-                        If ValueUDecimal Then
+                        If ValueULong Then
                             Me.Enabled = m_EnabledOnTrue
                         Else
                             Me.Enabled = (Not m_EnabledOnTrue)
@@ -1789,13 +1787,13 @@ SkipEnabledEval:
                                 m_ForeColorTagV01Value = True
                             End If
                         Case UpdateDataTypes.LongInteger
-                            If ValueDecimal Then
+                            If ValueLong Then
                                 m_ForeColorTagV01Value = True
                             Else
                                 m_ForeColorTagV01Value = False
                             End If
                         Case UpdateDataTypes.ULongInteger
-                            If ValueUDecimal Then
+                            If ValueULong Then
                                 m_ForeColorTagV01Value = True
                             Else
                                 m_ForeColorTagV01Value = False
@@ -1876,13 +1874,13 @@ SkipEnabledEval:
                                 m_ForeColorTagV02Value = True
                             End If
                         Case UpdateDataTypes.LongInteger
-                            If ValueDecimal Then
+                            If ValueLong Then
                                 m_ForeColorTagV02Value = True
                             Else
                                 m_ForeColorTagV02Value = False
                             End If
                         Case UpdateDataTypes.ULongInteger
-                            If ValueUDecimal Then
+                            If ValueULong Then
                                 m_ForeColorTagV02Value = True
                             Else
                                 m_ForeColorTagV02Value = False
@@ -1963,13 +1961,13 @@ SkipEnabledEval:
                                 m_ForeColorTagV03Value = True
                             End If
                         Case UpdateDataTypes.LongInteger
-                            If ValueDecimal Then
+                            If ValueLong Then
                                 m_ForeColorTagV03Value = True
                             Else
                                 m_ForeColorTagV03Value = False
                             End If
                         Case UpdateDataTypes.ULongInteger
-                            If ValueUDecimal Then
+                            If ValueULong Then
                                 m_ForeColorTagV03Value = True
                             Else
                                 m_ForeColorTagV03Value = False
@@ -2050,13 +2048,13 @@ SkipEnabledEval:
                                 m_ForeColorTagV04Value = True
                             End If
                         Case UpdateDataTypes.LongInteger
-                            If ValueDecimal Then
+                            If ValueLong Then
                                 m_ForeColorTagV04Value = True
                             Else
                                 m_ForeColorTagV04Value = False
                             End If
                         Case UpdateDataTypes.ULongInteger
-                            If ValueUDecimal Then
+                            If ValueULong Then
                                 m_ForeColorTagV04Value = True
                             Else
                                 m_ForeColorTagV04Value = False
@@ -2137,13 +2135,13 @@ SkipEnabledEval:
                                 m_ForeColorTagV05Value = True
                             End If
                         Case UpdateDataTypes.LongInteger
-                            If ValueDecimal Then
+                            If ValueLong Then
                                 m_ForeColorTagV05Value = True
                             Else
                                 m_ForeColorTagV05Value = False
                             End If
                         Case UpdateDataTypes.ULongInteger
-                            If ValueUDecimal Then
+                            If ValueULong Then
                                 m_ForeColorTagV05Value = True
                             Else
                                 m_ForeColorTagV05Value = False
@@ -2323,13 +2321,13 @@ SkipEnabledEval:
                                 m_BackgroundTagV01Value = True
                             End If
                         Case UpdateDataTypes.LongInteger
-                            If ValueDecimal Then
+                            If ValueLong Then
                                 m_BackgroundTagV01Value = True
                             Else
                                 m_BackgroundTagV01Value = False
                             End If
                         Case UpdateDataTypes.ULongInteger
-                            If ValueUDecimal Then
+                            If ValueULong Then
                                 m_BackgroundTagV01Value = True
                             Else
                                 m_BackgroundTagV01Value = False
@@ -2410,13 +2408,13 @@ SkipEnabledEval:
                                 m_BackgroundTagV02Value = True
                             End If
                         Case UpdateDataTypes.LongInteger
-                            If ValueDecimal Then
+                            If ValueLong Then
                                 m_BackgroundTagV02Value = True
                             Else
                                 m_BackgroundTagV02Value = False
                             End If
                         Case UpdateDataTypes.ULongInteger
-                            If ValueUDecimal Then
+                            If ValueULong Then
                                 m_BackgroundTagV02Value = True
                             Else
                                 m_BackgroundTagV02Value = False
@@ -2497,13 +2495,13 @@ SkipEnabledEval:
                                 m_BackgroundTagV03Value = True
                             End If
                         Case UpdateDataTypes.LongInteger
-                            If ValueDecimal Then
+                            If ValueLong Then
                                 m_BackgroundTagV03Value = True
                             Else
                                 m_BackgroundTagV03Value = False
                             End If
                         Case UpdateDataTypes.ULongInteger
-                            If ValueUDecimal Then
+                            If ValueULong Then
                                 m_BackgroundTagV03Value = True
                             Else
                                 m_BackgroundTagV03Value = False
@@ -2584,13 +2582,13 @@ SkipEnabledEval:
                                 m_BackgroundTagV04Value = True
                             End If
                         Case UpdateDataTypes.LongInteger
-                            If ValueDecimal Then
+                            If ValueLong Then
                                 m_BackgroundTagV04Value = True
                             Else
                                 m_BackgroundTagV04Value = False
                             End If
                         Case UpdateDataTypes.ULongInteger
-                            If ValueUDecimal Then
+                            If ValueULong Then
                                 m_BackgroundTagV04Value = True
                             Else
                                 m_BackgroundTagV04Value = False
@@ -2671,13 +2669,13 @@ SkipEnabledEval:
                                 m_BackgroundTagV05Value = True
                             End If
                         Case UpdateDataTypes.LongInteger
-                            If ValueDecimal Then
+                            If ValueLong Then
                                 m_BackgroundTagV05Value = True
                             Else
                                 m_BackgroundTagV05Value = False
                             End If
                         Case UpdateDataTypes.ULongInteger
-                            If ValueUDecimal Then
+                            If ValueULong Then
                                 m_BackgroundTagV05Value = True
                             Else
                                 m_BackgroundTagV05Value = False
@@ -2844,9 +2842,9 @@ SkipEnabledEval:
                             End If
                             MyBase.ImageIndex = CInt(Int(tmpDbl * m_ImageIndexGain) + m_ImageIndexOffset)
                         Case UpdateDataTypes.LongInteger
-                            MyBase.ImageIndex = CInt(Int(CDbl(ValueDecimal) * m_ImageIndexGain) + m_ImageIndexOffset)
+                            MyBase.ImageIndex = CInt(Int(CDbl(ValueLong) * m_ImageIndexGain) + m_ImageIndexOffset)
                         Case UpdateDataTypes.ULongInteger
-                            MyBase.ImageIndex = CInt(Int(CDbl(ValueUDecimal) * m_ImageIndexGain) + m_ImageIndexOffset)
+                            MyBase.ImageIndex = CInt(Int(CDbl(ValueULong) * m_ImageIndexGain) + m_ImageIndexOffset)
                         Case UpdateDataTypes.UIntegerNumber
                             MyBase.ImageIndex = CInt(Int(CDbl(ValueUInteger) * m_ImageIndexGain) + m_ImageIndexOffset)
                         Case UpdateDataTypes.ShortInteger
@@ -2900,9 +2898,9 @@ SkipEnabledEval:
                             End If
                             MyBase.Left = CInt(Int(tmpDbl * m_Location_X_Gain) + m_Location_X_Offset)
                         Case UpdateDataTypes.LongInteger
-                            MyBase.Left = CInt(Int(CDbl(ValueDecimal) * m_Location_X_Gain) + m_Location_X_Offset)
+                            MyBase.Left = CInt(Int(CDbl(ValueLong) * m_Location_X_Gain) + m_Location_X_Offset)
                         Case UpdateDataTypes.ULongInteger
-                            MyBase.Left = CInt(Int(CDbl(ValueUDecimal) * m_Location_X_Gain) + m_Location_X_Offset)
+                            MyBase.Left = CInt(Int(CDbl(ValueULong) * m_Location_X_Gain) + m_Location_X_Offset)
                         Case UpdateDataTypes.UIntegerNumber
                             MyBase.Left = CInt(Int(CDbl(ValueUInteger) * m_Location_X_Gain) + m_Location_X_Offset)
                         Case UpdateDataTypes.ShortInteger
@@ -2954,9 +2952,9 @@ SkipEnabledEval:
                             End If
                             MyBase.Top = CInt(Int(tmpDbl * m_Location_Y_Gain) + m_Location_Y_Offset)
                         Case UpdateDataTypes.LongInteger
-                            MyBase.Top = CInt(Int(CDbl(ValueDecimal) * m_Location_Y_Gain) + m_Location_Y_Offset)
+                            MyBase.Top = CInt(Int(CDbl(ValueLong) * m_Location_Y_Gain) + m_Location_Y_Offset)
                         Case UpdateDataTypes.ULongInteger
-                            MyBase.Top = CInt(Int(CDbl(ValueUDecimal) * m_Location_Y_Gain) + m_Location_Y_Offset)
+                            MyBase.Top = CInt(Int(CDbl(ValueULong) * m_Location_Y_Gain) + m_Location_Y_Offset)
                         Case UpdateDataTypes.UIntegerNumber
                             MyBase.Top = CInt(Int(CDbl(ValueUInteger) * m_Location_Y_Gain) + m_Location_Y_Offset)
                         Case UpdateDataTypes.ShortInteger
@@ -3006,9 +3004,9 @@ SkipEnabledEval:
                             End If
                             MyBase.Width = CInt(Int(tmpDbl * m_Size_Width_Gain) + m_Size_Width_Offset)
                         Case UpdateDataTypes.LongInteger
-                            MyBase.Width = CInt(Int(CDbl(ValueDecimal) * m_Size_Width_Gain) + m_Size_Width_Offset)
+                            MyBase.Width = CInt(Int(CDbl(ValueLong) * m_Size_Width_Gain) + m_Size_Width_Offset)
                         Case UpdateDataTypes.ULongInteger
-                            MyBase.Width = CInt(Int(CDbl(ValueUDecimal) * m_Size_Width_Gain) + m_Size_Width_Offset)
+                            MyBase.Width = CInt(Int(CDbl(ValueULong) * m_Size_Width_Gain) + m_Size_Width_Offset)
                         Case UpdateDataTypes.UIntegerNumber
                             MyBase.Width = CInt(Int(CDbl(ValueUInteger) * m_Size_Width_Gain) + m_Size_Width_Offset)
                         Case UpdateDataTypes.ShortInteger
@@ -3058,9 +3056,9 @@ SkipEnabledEval:
                             End If
                             MyBase.Height = CInt(Int(tmpDbl * m_Size_Height_Gain) + m_Size_Height_Offset)
                         Case UpdateDataTypes.LongInteger
-                            MyBase.Height = CInt(Int(CDbl(ValueDecimal) * m_Size_Height_Gain) + m_Size_Height_Offset)
+                            MyBase.Height = CInt(Int(CDbl(ValueLong) * m_Size_Height_Gain) + m_Size_Height_Offset)
                         Case UpdateDataTypes.ULongInteger
-                            MyBase.Height = CInt(Int(CDbl(ValueUDecimal) * m_Size_Height_Gain) + m_Size_Height_Offset)
+                            MyBase.Height = CInt(Int(CDbl(ValueULong) * m_Size_Height_Gain) + m_Size_Height_Offset)
                         Case UpdateDataTypes.UIntegerNumber
                             MyBase.Height = CInt(Int(CDbl(ValueUInteger) * m_Size_Height_Gain) + m_Size_Height_Offset)
                         Case UpdateDataTypes.ShortInteger
@@ -3114,9 +3112,9 @@ SkipEnabledEval:
                         Case UpdateDataTypes.TextString
                             MyBase.Tag = ValueString
                         Case UpdateDataTypes.LongInteger
-                            MyBase.Tag = ValueDecimal.ToString(m_TagFormatInteger)
+                            MyBase.Tag = ValueLong.ToString(m_TagFormatInteger)
                         Case UpdateDataTypes.ULongInteger
-                            MyBase.Tag = ValueUDecimal.ToString(m_TagFormatInteger)
+                            MyBase.Tag = ValueULong.ToString(m_TagFormatInteger)
                         Case UpdateDataTypes.UIntegerNumber
                             MyBase.Tag = ValueUInteger.ToString(m_TagFormatInteger)
                         Case UpdateDataTypes.ShortInteger
@@ -3175,13 +3173,13 @@ SkipEnabledEval:
                                 Me.Visible = m_VisibleOnTrue
                             End If
                         Case UpdateDataTypes.LongInteger
-                            If ValueDecimal Then
+                            If ValueLong Then
                                 Me.Visible = m_VisibleOnTrue
                             Else
                                 Me.Visible = (Not m_VisibleOnTrue)
                             End If
                         Case UpdateDataTypes.ULongInteger
-                            If ValueUDecimal Then
+                            If ValueULong Then
                                 Me.Visible = m_VisibleOnTrue
                             Else
                                 Me.Visible = (Not m_VisibleOnTrue)
@@ -3360,10 +3358,10 @@ SkipEnabledEval:
     ''' </summary>
     Protected Sub New(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
         MyBase.New()
-        Dim V01 As Integer = info.GetInt32("VersionNumber")
+        Dim StoredVersion As Integer = info.GetInt32("VersionNumber")
         ' Version 1 fields are all read without checks. A stream missing any of these keys
         ' makes SerializationInfo throw SerializationException.
-        If V01 >= 1 Then
+        If StoredVersion >= 1 Then
             'Version 1
             ReDim m_TagMessages(-1)
             Dim tagcount As Integer
@@ -3426,7 +3424,7 @@ SkipEnabledEval:
 
         ' Version 2 adds the ticker settings. A version 1 stream leaves them at their defaults
         ' of 50, 600 and "  -  ".
-        If V01 >= 2 Then
+        If StoredVersion >= 2 Then
             'Version 2
             m_TextMessageLength = info.GetInt32("TextMessageLength")
             m_CharsPerMinute = info.GetInt32("CharsPerMinute")
