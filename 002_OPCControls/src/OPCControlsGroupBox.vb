@@ -2025,9 +2025,9 @@ Public Class OPCControlsGroupBox
             Dim ForeColorV03Value As Boolean = False
             Dim ForeColorV04Value As Boolean = False
             Dim ForeColorV05Value As Boolean = False
-            Dim ForeColorQuality As Boolean
+            Dim ForeColorQualityBad As Boolean
             ForeColorV01Value = False
-            ForeColorQuality = False
+            ForeColorQualityBad = False
             ' The quality flags start False, so until a configured level has reported once,
             ' reaching it selects the bad-quality colour. For example, with levels 1 and 2
             ' configured and only level 2 reported, level 1 still counts as bad.
@@ -2037,49 +2037,49 @@ Public Class OPCControlsGroupBox
                         ForeColorV01Value = True
                     End If
                 Else
-                    ForeColorQuality = True
+                    ForeColorQualityBad = True
                 End If
             End If
             ' A True at a higher level stops the walk before lower levels are looked at. If level
             ' 1 is True and level 2 has bad quality, ForeColor is still ForeColorOPCSystemsTrue.
-            If Not ForeColorQuality And Not ForeColorV01Value Then
+            If Not ForeColorQualityBad And Not ForeColorV01Value Then
                 If m_ForeColorV02TagPath <> "" Then
                     If m_ForeColorTagV02Quality Then
                         If m_ForeColorTagV02Value Then
                             ForeColorV02Value = True
                         End If
                     Else
-                        ForeColorQuality = True
+                        ForeColorQualityBad = True
                     End If
                 End If
-                If Not ForeColorQuality And Not ForeColorV02Value Then
+                If Not ForeColorQualityBad And Not ForeColorV02Value Then
                     If m_ForeColorV03TagPath <> "" Then
                         If m_ForeColorTagV03Quality Then
                             If m_ForeColorTagV03Value Then
                                 ForeColorV03Value = True
                             End If
                         Else
-                            ForeColorQuality = True
+                            ForeColorQualityBad = True
                         End If
                     End If
-                    If Not ForeColorQuality And Not ForeColorV03Value Then
+                    If Not ForeColorQualityBad And Not ForeColorV03Value Then
                         If m_ForeColorV04TagPath <> "" Then
                             If m_ForeColorTagV04Quality Then
                                 If m_ForeColorTagV04Value Then
                                     ForeColorV04Value = True
                                 End If
                             Else
-                                ForeColorQuality = True
+                                ForeColorQualityBad = True
                             End If
                         End If
-                        If Not ForeColorQuality And Not ForeColorV04Value Then
+                        If Not ForeColorQualityBad And Not ForeColorV04Value Then
                             If m_ForeColorV05TagPath <> "" Then
                                 If m_ForeColorTagV05Quality Then
                                     If m_ForeColorTagV05Value Then
                                         ForeColorV05Value = True
                                     End If
                                 Else
-                                    ForeColorQuality = True
+                                    ForeColorQualityBad = True
                                 End If
                             End If
                         End If
@@ -2088,7 +2088,7 @@ Public Class OPCControlsGroupBox
             End If
             ' Bad quality takes precedence over every True colour, but only for a bad level
             ' reached by the walk.
-            If ForeColorQuality Then
+            If ForeColorQualityBad Then
                 ForeColor = m_ForeColorBadQualityColor
             ElseIf ForeColorV01Value Then
                 ForeColor = m_ForeColorTrue
@@ -2560,7 +2560,7 @@ Public Class OPCControlsGroupBox
             Dim BackgroundV03Value As Boolean = False
             Dim BackgroundV04Value As Boolean = False
             Dim BackgroundV05Value As Boolean = False
-            Dim BackgroundQuality As Boolean = False
+            Dim BackgroundQualityBad As Boolean = False
             BackgroundV01Value = False
             ' Uses the field rather than the property for level 1. Both hold the same string.
             If m_BackColorTagPath <> "" Then
@@ -2569,47 +2569,47 @@ Public Class OPCControlsGroupBox
                         BackgroundV01Value = True
                     End If
                 Else
-                    BackgroundQuality = True
+                    BackgroundQualityBad = True
                 End If
             End If
-            If Not BackgroundQuality And Not BackgroundV01Value Then
+            If Not BackgroundQualityBad And Not BackgroundV01Value Then
                 If m_BackColorV02TagPath <> "" Then
                     If m_BackgroundTagV02Quality Then
                         If m_BackgroundTagV02Value Then
                             BackgroundV02Value = True
                         End If
                     Else
-                        BackgroundQuality = True
+                        BackgroundQualityBad = True
                     End If
                 End If
-                If Not BackgroundQuality And Not BackgroundV02Value Then
+                If Not BackgroundQualityBad And Not BackgroundV02Value Then
                     If m_BackColorV03TagPath <> "" Then
                         If m_BackgroundTagV03Quality Then
                             If m_BackgroundTagV03Value Then
                                 BackgroundV03Value = True
                             End If
                         Else
-                            BackgroundQuality = True
+                            BackgroundQualityBad = True
                         End If
                     End If
-                    If Not BackgroundQuality And Not BackgroundV03Value Then
+                    If Not BackgroundQualityBad And Not BackgroundV03Value Then
                         If m_BackColorV04TagPath <> "" Then
                             If m_BackgroundTagV04Quality Then
                                 If m_BackgroundTagV04Value Then
                                     BackgroundV04Value = True
                                 End If
                             Else
-                                BackgroundQuality = True
+                                BackgroundQualityBad = True
                             End If
                         End If
-                        If Not BackgroundQuality And Not BackgroundV04Value Then
+                        If Not BackgroundQualityBad And Not BackgroundV04Value Then
                             If m_BackColorV05TagPath <> "" Then
                                 If m_BackgroundTagV05Quality Then
                                     If m_BackgroundTagV05Value Then
                                         BackgroundV05Value = True
                                     End If
                                 Else
-                                    BackgroundQuality = True
+                                    BackgroundQualityBad = True
                                 End If
                             End If
                         End If
@@ -2618,7 +2618,7 @@ Public Class OPCControlsGroupBox
             End If
             ' Bad quality outranks every True colour once the walk has reached a bad configured
             ' level.
-            If BackgroundQuality Then
+            If BackgroundQualityBad Then
                 BackColor = m_BackColorBadQualityColor
             ElseIf BackgroundV01Value Then
                 BackColor = m_BackColorTrue
