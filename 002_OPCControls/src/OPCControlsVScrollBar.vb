@@ -1921,7 +1921,7 @@ Public Property TextShowTimeStampFormat() As String
         End If
         'Write to ValueOPCSystems_Tag if SetValue is turned on
         If m_SetValue And Not m_ValueTagPath = "" Then
-            Dim ValueWritten As Boolean = False
+            Dim AttemptWrite As Boolean = False
             Dim ValueTagPath As String = m_ValueTagPath
             Dim ValueObject As Object
             Dim ValueDouble As Double
@@ -1947,49 +1947,49 @@ Public Property TextShowTimeStampFormat() As String
                     Case UpdateDataTypes.DoubleFloat
                         ValueDouble = e.NewValue
                         ValueObject = ValueDouble
-                        ValueWritten = True
+                        AttemptWrite = True
                     Case UpdateDataTypes.IntegerNumber
                         ValueInteger = e.NewValue
                         ValueObject = ValueInteger
-                        ValueWritten = True
+                        AttemptWrite = True
                     Case UpdateDataTypes.LogicalDiscrete
                         ' Any positive position writes True. Zero and negative positions write
                         ' False, so a range of -10..10 gives False for the whole lower half.
                         If e.NewValue > 0 Then
                             ValueBoolean = True
                             ValueObject = ValueBoolean
-                            ValueWritten = True
+                            AttemptWrite = True
                         Else
                             ValueBoolean = False
                             ValueObject = ValueBoolean
-                            ValueWritten = True
+                            AttemptWrite = True
                         End If
                     Case UpdateDataTypes.TextString
                         ' A text tag receives the position as plain decimal text, for example
                         ' "37". No format string is applied on the way back.
                         ValueString = e.NewValue.ToString
                         ValueObject = ValueString
-                        ValueWritten = True
+                        AttemptWrite = True
                     Case UpdateDataTypes.LongInteger
                         ValueLong = e.NewValue
                         ValueObject = ValueLong
-                        ValueWritten = True
+                        AttemptWrite = True
                     Case UpdateDataTypes.ULongInteger
                         ValueULong = CULng(e.NewValue)
                         ValueObject = ValueULong
-                        ValueWritten = True
+                        AttemptWrite = True
                     Case UpdateDataTypes.UIntegerNumber
                         ValueUInteger = CUInt(e.NewValue)
                         ValueObject = ValueUInteger
-                        ValueWritten = True
+                        AttemptWrite = True
                     Case UpdateDataTypes.ShortInteger
                         ValueShort = CShort(e.NewValue)
                         ValueObject = ValueShort
-                        ValueWritten = True
+                        AttemptWrite = True
                     Case UpdateDataTypes.UShortInteger
                         ValueUShort = CUShort(e.NewValue)
                         ValueObject = ValueUShort
-                        ValueWritten = True
+                        AttemptWrite = True
                     Case UpdateDataTypes.SByteInteger
                         ' CSByte, CByte, CShort, CUShort, CUInt and CULng throw OverflowException
                         ' when the position does not fit the target type. For example, 200 does not
@@ -1997,24 +1997,24 @@ Public Property TextShowTimeStampFormat() As String
                         ' below then drops the write without any message.
                         ValueSByte = CSByte(e.NewValue)
                         ValueObject = ValueSByte
-                        ValueWritten = True
+                        AttemptWrite = True
                     Case UpdateDataTypes.ByteInteger
                         ValueByte = CByte(e.NewValue)
                         ValueObject = ValueByte
-                        ValueWritten = True
+                        AttemptWrite = True
                     Case UpdateDataTypes.SingleFloat
                         ValueSingle = e.NewValue
                         ValueObject = ValueSingle
-                        ValueWritten = True
+                        AttemptWrite = True
                     Case Else
                         ValueDouble = e.NewValue
                         ValueObject = ValueDouble
-                        ValueWritten = True
+                        AttemptWrite = True
                 End Select
 
-                ' Every branch above sets ValueWritten. So once the Select finishes without an
+                ' Every branch above sets AttemptWrite. So once the Select finishes without an
                 ' exception, a write always follows.
-                If ValueWritten Then
+                If AttemptWrite Then
                     Dim TagPaths(0) As String
                     Dim ValueObjects(0) As Object
                     TagPaths(0) = ValueTagPath
