@@ -1546,14 +1546,14 @@ Imports System.Security.Cryptography
 
 #Region " BackColor "
 #Region " Color Update "
-        ' ColorUpdate records whether any ForeColor path matched this update; it decides whether
+        ' ForeColorUpdate records whether any ForeColor path matched this update; it decides whether
         ' the render below runs.
-        Dim ColorUpdate As Boolean = False
+        Dim ForeColorUpdate As Boolean = False
         'ForeColor V01
         If m_ForeColorTagPath = FullTagPath Then
             ' Set even when quality is bad, so that a level turning bad also repaints the control
             ' in the bad-quality colour.
-            ColorUpdate = True
+            ForeColorUpdate = True
             If Quality = True Then
                 ' Quality is set before the Select, so the Catch below can set it back if
                 ' conversion throws. A level's Value flag keeps its previous contents when quality
@@ -1651,7 +1651,7 @@ Imports System.Security.Cryptography
 
         'v02
         If m_ForeColorV02TagPath = FullTagPath Then
-            ColorUpdate = True
+            ForeColorUpdate = True
             If Quality = True Then
                 m_ForeColorTagV02Quality = True
                 Try
@@ -1739,7 +1739,7 @@ Imports System.Security.Cryptography
 
         'V03
         If m_ForeColorV03TagPath = FullTagPath Then
-            ColorUpdate = True
+            ForeColorUpdate = True
             If Quality = True Then
                 m_ForeColorTagV03Quality = True
                 Try
@@ -1826,7 +1826,7 @@ Imports System.Security.Cryptography
         End If
         'v04
         If m_ForeColorV04TagPath = FullTagPath Then
-            ColorUpdate = True
+            ForeColorUpdate = True
             If Quality = True Then
                 m_ForeColorTagV04Quality = True
                 Try
@@ -1914,7 +1914,7 @@ Imports System.Security.Cryptography
 
         'v05
         If m_ForeColorV05TagPath = FullTagPath Then
-            ColorUpdate = True
+            ForeColorUpdate = True
             If Quality = True Then
                 m_ForeColorTagV05Quality = True
                 Try
@@ -2005,7 +2005,7 @@ Imports System.Security.Cryptography
         ' The colour is recomputed only when this update touched one of the five ForeColor paths,
         ' and it is recomputed from the stored flags of all five levels, not just the one that
         ' changed.
-        If ColorUpdate Then
+        If ForeColorUpdate Then
             'Color Update Needed
             Dim ForeColorQualityBad As Boolean = False
             Dim ForeColorUseV01 As Boolean = False
@@ -2103,7 +2103,7 @@ Imports System.Security.Cryptography
         End If
 #End Region
 
-        ' Same role as ColorUpdate, for the BackColor levels.
+        ' Same role as ForeColorUpdate, for the BackColor levels.
         Dim BackgroundUpdate As Boolean = False
 #Region " Color Variable Update "
         'V01
