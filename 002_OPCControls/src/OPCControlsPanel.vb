@@ -2167,7 +2167,7 @@ Partial Public Class OPCControlsPanel
                 Dim dMathX As Double
                 ' The rule is Left = Int(Gain * Value) + Offset for every numeric type. Double and
                 ' Single multiply directly, and the other types pass through a Double first.
-                Dim iDoTheMath As Int32
+                Dim ScaledPixels As Int32
                 Try
                     Select Case UpdateDataType
                         Case UpdateDataTypes.DoubleFloat
@@ -2176,12 +2176,12 @@ Partial Public Class OPCControlsPanel
                             ' gain 2, offset 5 gives Int(25.4) + 5 = 30. Value -2.5, gain 1,
                             ' offset 0 gives -3, not -2. A result outside the Int32 range throws
                             ' on that conversion, and the catch applies the bad-quality position.
-                            iDoTheMath = Int(UpdateDataDblFloat * m_Location_X_Gain) + m_Location_X_Offset
-                            Me.Left = iDoTheMath
+                            ScaledPixels = Int(UpdateDataDblFloat * m_Location_X_Gain) + m_Location_X_Offset
+                            Me.Left = ScaledPixels
                         Case UpdateDataTypes.IntegerNumber
                             dMathX = UpdateDataIntgr
-                            iDoTheMath = Int(dMathX * m_Location_X_Gain) + m_Location_X_Offset
-                            Me.Left = iDoTheMath
+                            ScaledPixels = Int(dMathX * m_Location_X_Gain) + m_Location_X_Offset
+                            Me.Left = ScaledPixels
                         Case UpdateDataTypes.LogicalDiscrete
                             ' Boolean maps to 1 or 0 before the gain. Example: gain 50 and offset
                             ' 10 put the panel at 60 when True and at 10 when False.
@@ -2190,8 +2190,8 @@ Partial Public Class OPCControlsPanel
                             Else
                                 dMathX = 0
                             End If
-                            iDoTheMath = Int(dMathX * m_Location_X_Gain) + m_Location_X_Offset
-                            Me.Left = iDoTheMath
+                            ScaledPixels = Int(dMathX * m_Location_X_Gain) + m_Location_X_Offset
+                            Me.Left = ScaledPixels
                         Case UpdateDataTypes.TextString
                             If IsNumeric(UpdateDataTextString) = True Then
                                 dMathX = Convert.ToDouble(UpdateDataTextString)
@@ -2202,39 +2202,39 @@ Partial Public Class OPCControlsPanel
                                     dMathX = 0
                                 End If
                             End If
-                            iDoTheMath = Int(dMathX * m_Location_X_Gain) + m_Location_X_Offset
-                            Me.Left = iDoTheMath
+                            ScaledPixels = Int(dMathX * m_Location_X_Gain) + m_Location_X_Offset
+                            Me.Left = ScaledPixels
                         Case UpdateDataTypes.LongInteger
                             dMathX = UpdateDataLngInt
-                            iDoTheMath = Int(dMathX * m_Location_X_Gain) + m_Location_X_Offset
-                            Me.Left = iDoTheMath
+                            ScaledPixels = Int(dMathX * m_Location_X_Gain) + m_Location_X_Offset
+                            Me.Left = ScaledPixels
                         Case UpdateDataTypes.ULongInteger
                             dMathX = UpdateDataULngInt
-                            iDoTheMath = Int(dMathX * m_Location_X_Gain) + m_Location_X_Offset
-                            Me.Left = iDoTheMath
+                            ScaledPixels = Int(dMathX * m_Location_X_Gain) + m_Location_X_Offset
+                            Me.Left = ScaledPixels
                         Case UpdateDataTypes.UIntegerNumber
                             dMathX = UpdateDataUIntgr
-                            iDoTheMath = Int(dMathX * m_Location_X_Gain) + m_Location_X_Offset
-                            Me.Left = iDoTheMath
+                            ScaledPixels = Int(dMathX * m_Location_X_Gain) + m_Location_X_Offset
+                            Me.Left = ScaledPixels
                         Case UpdateDataTypes.ShortInteger
                             dMathX = UpdateDataShrtInt
-                            iDoTheMath = Int(dMathX * m_Location_X_Gain) + m_Location_X_Offset
-                            Me.Left = iDoTheMath
+                            ScaledPixels = Int(dMathX * m_Location_X_Gain) + m_Location_X_Offset
+                            Me.Left = ScaledPixels
                         Case UpdateDataTypes.UShortInteger
                             dMathX = UpdateDataUShrtInt
-                            iDoTheMath = Int(dMathX * m_Location_X_Gain) + m_Location_X_Offset
-                            Me.Left = iDoTheMath
+                            ScaledPixels = Int(dMathX * m_Location_X_Gain) + m_Location_X_Offset
+                            Me.Left = ScaledPixels
                         Case UpdateDataTypes.SByteInteger
                             dMathX = UpdateDataSByte
-                            iDoTheMath = Int(dMathX * m_Location_X_Gain) + m_Location_X_Offset
-                            Me.Left = iDoTheMath
+                            ScaledPixels = Int(dMathX * m_Location_X_Gain) + m_Location_X_Offset
+                            Me.Left = ScaledPixels
                         Case UpdateDataTypes.ByteInteger
                             dMathX = UpdateDataByte
-                            iDoTheMath = Int(dMathX * m_Location_X_Gain) + m_Location_X_Offset
-                            Me.Left = iDoTheMath
+                            ScaledPixels = Int(dMathX * m_Location_X_Gain) + m_Location_X_Offset
+                            Me.Left = ScaledPixels
                         Case UpdateDataTypes.SingleFloat
-                            iDoTheMath = Int(UpdateDataSglFloat * m_Location_X_Gain) + m_Location_X_Offset
-                            Me.Left = iDoTheMath
+                            ScaledPixels = Int(UpdateDataSglFloat * m_Location_X_Gain) + m_Location_X_Offset
+                            Me.Left = ScaledPixels
                     End Select
                 Catch ex As Exception
                     ' Overflow, conversion and assignment errors all land here and use the
@@ -2251,26 +2251,26 @@ Partial Public Class OPCControlsPanel
             If Quality = True Then
                 'Set Location.Y Position based on Data Type and Value
                 Dim dMathY As Double
-                Dim iDoTheMath As Int32
+                Dim ScaledPixels As Int32
                 Try
                     ' Same rule as Location.X, applied to Top. Example: value 3, gain 10, offset
                     ' -5 gives 25.
                     Select Case UpdateDataType
                         Case UpdateDataTypes.DoubleFloat
-                            iDoTheMath = Int(UpdateDataDblFloat * m_Location_Y_Gain) + m_Location_Y_Offset
-                            Me.Top = iDoTheMath
+                            ScaledPixels = Int(UpdateDataDblFloat * m_Location_Y_Gain) + m_Location_Y_Offset
+                            Me.Top = ScaledPixels
                         Case UpdateDataTypes.IntegerNumber
                             dMathY = UpdateDataIntgr
-                            iDoTheMath = Int(dMathY * m_Location_Y_Gain) + m_Location_Y_Offset
-                            Me.Top = iDoTheMath
+                            ScaledPixels = Int(dMathY * m_Location_Y_Gain) + m_Location_Y_Offset
+                            Me.Top = ScaledPixels
                         Case UpdateDataTypes.LogicalDiscrete
                             If UpdateDataBoolean = True Then
                                 dMathY = 1
                             Else
                                 dMathY = 0
                             End If
-                            iDoTheMath = Int(dMathY * m_Location_Y_Gain) + m_Location_Y_Offset
-                            Me.Top = iDoTheMath
+                            ScaledPixels = Int(dMathY * m_Location_Y_Gain) + m_Location_Y_Offset
+                            Me.Top = ScaledPixels
                         Case UpdateDataTypes.TextString
                             If IsNumeric(UpdateDataTextString) = True Then
                                 dMathY = Convert.ToDouble(UpdateDataTextString)
@@ -2281,39 +2281,39 @@ Partial Public Class OPCControlsPanel
                                     dMathY = 0
                                 End If
                             End If
-                            iDoTheMath = Int(dMathY * m_Location_Y_Gain) + m_Location_Y_Offset
-                            Me.Top = iDoTheMath
+                            ScaledPixels = Int(dMathY * m_Location_Y_Gain) + m_Location_Y_Offset
+                            Me.Top = ScaledPixels
                         Case UpdateDataTypes.LongInteger
                             dMathY = UpdateDataLngInt
-                            iDoTheMath = Int(dMathY * m_Location_Y_Gain) + m_Location_Y_Offset
-                            Me.Top = iDoTheMath
+                            ScaledPixels = Int(dMathY * m_Location_Y_Gain) + m_Location_Y_Offset
+                            Me.Top = ScaledPixels
                         Case UpdateDataTypes.ULongInteger
                             dMathY = UpdateDataULngInt
-                            iDoTheMath = Int(dMathY * m_Location_Y_Gain) + m_Location_Y_Offset
-                            Me.Top = iDoTheMath
+                            ScaledPixels = Int(dMathY * m_Location_Y_Gain) + m_Location_Y_Offset
+                            Me.Top = ScaledPixels
                         Case UpdateDataTypes.UIntegerNumber
                             dMathY = UpdateDataUIntgr
-                            iDoTheMath = Int(dMathY * m_Location_Y_Gain) + m_Location_Y_Offset
-                            Me.Top = iDoTheMath
+                            ScaledPixels = Int(dMathY * m_Location_Y_Gain) + m_Location_Y_Offset
+                            Me.Top = ScaledPixels
                         Case UpdateDataTypes.ShortInteger
                             dMathY = UpdateDataShrtInt
-                            iDoTheMath = Int(dMathY * m_Location_Y_Gain) + m_Location_Y_Offset
-                            Me.Top = iDoTheMath
+                            ScaledPixels = Int(dMathY * m_Location_Y_Gain) + m_Location_Y_Offset
+                            Me.Top = ScaledPixels
                         Case UpdateDataTypes.UShortInteger
                             dMathY = UpdateDataUShrtInt
-                            iDoTheMath = Int(dMathY * m_Location_Y_Gain) + m_Location_Y_Offset
-                            Me.Top = iDoTheMath
+                            ScaledPixels = Int(dMathY * m_Location_Y_Gain) + m_Location_Y_Offset
+                            Me.Top = ScaledPixels
                         Case UpdateDataTypes.SByteInteger
                             dMathY = UpdateDataSByte
-                            iDoTheMath = Int(dMathY * m_Location_Y_Gain) + m_Location_Y_Offset
-                            Me.Top = iDoTheMath
+                            ScaledPixels = Int(dMathY * m_Location_Y_Gain) + m_Location_Y_Offset
+                            Me.Top = ScaledPixels
                         Case UpdateDataTypes.ByteInteger
                             dMathY = UpdateDataByte
-                            iDoTheMath = Int(dMathY * m_Location_Y_Gain) + m_Location_Y_Offset
-                            Me.Top = iDoTheMath
+                            ScaledPixels = Int(dMathY * m_Location_Y_Gain) + m_Location_Y_Offset
+                            Me.Top = ScaledPixels
                         Case UpdateDataTypes.SingleFloat
-                            iDoTheMath = Int(UpdateDataSglFloat * m_Location_Y_Gain) + m_Location_Y_Offset
-                            Me.Top = iDoTheMath
+                            ScaledPixels = Int(UpdateDataSglFloat * m_Location_Y_Gain) + m_Location_Y_Offset
+                            Me.Top = ScaledPixels
                     End Select
                 Catch ex As Exception
                     Me.Top = m_Location_Y_BadQualityPosition
@@ -2328,27 +2328,27 @@ Partial Public Class OPCControlsPanel
             If Quality = True Then
                 'Set Size.Width based on Data Type and Value
                 Dim dMath_Width As Double
-                Dim iDoTheMath As Int32
+                Dim ScaledPixels As Int32
                 Try
                     ' Same rule, applied to Width. Example: value 40, gain 2.5, offset 20 gives
                     ' Int(100) + 20 = 120. Bad quality and errors use
                     ' Size_Width_OPCSystemsBadQualityWidth, which defaults to 100.
                     Select Case UpdateDataType
                         Case UpdateDataTypes.DoubleFloat
-                            iDoTheMath = Int(UpdateDataDblFloat * m_Size_Width_Gain) + m_Size_Width_Offset
-                            Me.Width = iDoTheMath
+                            ScaledPixels = Int(UpdateDataDblFloat * m_Size_Width_Gain) + m_Size_Width_Offset
+                            Me.Width = ScaledPixels
                         Case UpdateDataTypes.IntegerNumber
                             dMath_Width = UpdateDataIntgr
-                            iDoTheMath = Int(dMath_Width * m_Size_Width_Gain) + m_Size_Width_Offset
-                            Me.Width = iDoTheMath
+                            ScaledPixels = Int(dMath_Width * m_Size_Width_Gain) + m_Size_Width_Offset
+                            Me.Width = ScaledPixels
                         Case UpdateDataTypes.LogicalDiscrete
                             If UpdateDataBoolean = True Then
                                 dMath_Width = 1
                             Else
                                 dMath_Width = 0
                             End If
-                            iDoTheMath = Int(dMath_Width * m_Size_Width_Gain) + m_Size_Width_Offset
-                            Me.Width = iDoTheMath
+                            ScaledPixels = Int(dMath_Width * m_Size_Width_Gain) + m_Size_Width_Offset
+                            Me.Width = ScaledPixels
                         Case UpdateDataTypes.TextString
                             If IsNumeric(UpdateDataTextString) = True Then
                                 dMath_Width = Convert.ToDouble(UpdateDataTextString)
@@ -2359,39 +2359,39 @@ Partial Public Class OPCControlsPanel
                                     dMath_Width = 0
                                 End If
                             End If
-                            iDoTheMath = Int(dMath_Width * m_Size_Width_Gain) + m_Size_Width_Offset
-                            Me.Width = iDoTheMath
+                            ScaledPixels = Int(dMath_Width * m_Size_Width_Gain) + m_Size_Width_Offset
+                            Me.Width = ScaledPixels
                         Case UpdateDataTypes.LongInteger
                             dMath_Width = UpdateDataLngInt
-                            iDoTheMath = Int(dMath_Width * m_Size_Width_Gain) + m_Size_Width_Offset
-                            Me.Width = iDoTheMath
+                            ScaledPixels = Int(dMath_Width * m_Size_Width_Gain) + m_Size_Width_Offset
+                            Me.Width = ScaledPixels
                         Case UpdateDataTypes.ULongInteger
                             dMath_Width = UpdateDataULngInt
-                            iDoTheMath = Int(dMath_Width * m_Size_Width_Gain) + m_Size_Width_Offset
-                            Me.Width = iDoTheMath
+                            ScaledPixels = Int(dMath_Width * m_Size_Width_Gain) + m_Size_Width_Offset
+                            Me.Width = ScaledPixels
                         Case UpdateDataTypes.UIntegerNumber
                             dMath_Width = UpdateDataUIntgr
-                            iDoTheMath = Int(dMath_Width * m_Size_Width_Gain) + m_Size_Width_Offset
-                            Me.Width = iDoTheMath
+                            ScaledPixels = Int(dMath_Width * m_Size_Width_Gain) + m_Size_Width_Offset
+                            Me.Width = ScaledPixels
                         Case UpdateDataTypes.ShortInteger
                             dMath_Width = UpdateDataShrtInt
-                            iDoTheMath = Int(dMath_Width * m_Size_Width_Gain) + m_Size_Width_Offset
-                            Me.Width = iDoTheMath
+                            ScaledPixels = Int(dMath_Width * m_Size_Width_Gain) + m_Size_Width_Offset
+                            Me.Width = ScaledPixels
                         Case UpdateDataTypes.UShortInteger
                             dMath_Width = UpdateDataUShrtInt
-                            iDoTheMath = Int(dMath_Width * m_Size_Width_Gain) + m_Size_Width_Offset
-                            Me.Width = iDoTheMath
+                            ScaledPixels = Int(dMath_Width * m_Size_Width_Gain) + m_Size_Width_Offset
+                            Me.Width = ScaledPixels
                         Case UpdateDataTypes.SByteInteger
                             dMath_Width = UpdateDataSByte
-                            iDoTheMath = Int(dMath_Width * m_Size_Width_Gain) + m_Size_Width_Offset
-                            Me.Width = iDoTheMath
+                            ScaledPixels = Int(dMath_Width * m_Size_Width_Gain) + m_Size_Width_Offset
+                            Me.Width = ScaledPixels
                         Case UpdateDataTypes.ByteInteger
                             dMath_Width = UpdateDataByte
-                            iDoTheMath = Int(dMath_Width * m_Size_Width_Gain) + m_Size_Width_Offset
-                            Me.Width = iDoTheMath
+                            ScaledPixels = Int(dMath_Width * m_Size_Width_Gain) + m_Size_Width_Offset
+                            Me.Width = ScaledPixels
                         Case UpdateDataTypes.SingleFloat
-                            iDoTheMath = Int(UpdateDataSglFloat * m_Size_Width_Gain) + m_Size_Width_Offset
-                            Me.Width = iDoTheMath
+                            ScaledPixels = Int(UpdateDataSglFloat * m_Size_Width_Gain) + m_Size_Width_Offset
+                            Me.Width = ScaledPixels
                     End Select
                 Catch ex As Exception
                     Me.Width = m_Size_Width_BadQualityWidth
@@ -2406,26 +2406,26 @@ Partial Public Class OPCControlsPanel
             If Quality = True Then
                 'Set Size.Height based on Data Type and Value
                 Dim dMath_Height As Double
-                Dim iDoTheMath As Int32
+                Dim ScaledPixels As Int32
                 Try
                     ' Same rule, applied to Height. Example: value 7.9, gain 10, offset 0 gives
                     ' Int(79) = 79, and 7.99 gives Int(79.9) = 79.
                     Select Case UpdateDataType
                         Case UpdateDataTypes.DoubleFloat
-                            iDoTheMath = Int(UpdateDataDblFloat * m_Size_Height_Gain) + m_Size_Height_Offset
-                            Me.Height = iDoTheMath
+                            ScaledPixels = Int(UpdateDataDblFloat * m_Size_Height_Gain) + m_Size_Height_Offset
+                            Me.Height = ScaledPixels
                         Case UpdateDataTypes.IntegerNumber
                             dMath_Height = UpdateDataIntgr
-                            iDoTheMath = Int(dMath_Height * m_Size_Height_Gain) + m_Size_Height_Offset
-                            Me.Height = iDoTheMath
+                            ScaledPixels = Int(dMath_Height * m_Size_Height_Gain) + m_Size_Height_Offset
+                            Me.Height = ScaledPixels
                         Case UpdateDataTypes.LogicalDiscrete
                             If UpdateDataBoolean = True Then
                                 dMath_Height = 1
                             Else
                                 dMath_Height = 0
                             End If
-                            iDoTheMath = Int(dMath_Height * m_Size_Height_Gain) + m_Size_Height_Offset
-                            Me.Height = iDoTheMath
+                            ScaledPixels = Int(dMath_Height * m_Size_Height_Gain) + m_Size_Height_Offset
+                            Me.Height = ScaledPixels
                         Case UpdateDataTypes.TextString
                             If IsNumeric(UpdateDataTextString) = True Then
                                 dMath_Height = Convert.ToDouble(UpdateDataTextString)
@@ -2436,39 +2436,39 @@ Partial Public Class OPCControlsPanel
                                     dMath_Height = 0
                                 End If
                             End If
-                            iDoTheMath = Int(dMath_Height * m_Size_Height_Gain) + m_Size_Height_Offset
-                            Me.Height = iDoTheMath
+                            ScaledPixels = Int(dMath_Height * m_Size_Height_Gain) + m_Size_Height_Offset
+                            Me.Height = ScaledPixels
                         Case UpdateDataTypes.LongInteger
                             dMath_Height = UpdateDataLngInt
-                            iDoTheMath = Int(dMath_Height * m_Size_Height_Gain) + m_Size_Height_Offset
-                            Me.Height = iDoTheMath
+                            ScaledPixels = Int(dMath_Height * m_Size_Height_Gain) + m_Size_Height_Offset
+                            Me.Height = ScaledPixels
                         Case UpdateDataTypes.ULongInteger
                             dMath_Height = UpdateDataULngInt
-                            iDoTheMath = Int(dMath_Height * m_Size_Height_Gain) + m_Size_Height_Offset
-                            Me.Height = iDoTheMath
+                            ScaledPixels = Int(dMath_Height * m_Size_Height_Gain) + m_Size_Height_Offset
+                            Me.Height = ScaledPixels
                         Case UpdateDataTypes.UIntegerNumber
                             dMath_Height = UpdateDataUIntgr
-                            iDoTheMath = Int(dMath_Height * m_Size_Height_Gain) + m_Size_Height_Offset
-                            Me.Height = iDoTheMath
+                            ScaledPixels = Int(dMath_Height * m_Size_Height_Gain) + m_Size_Height_Offset
+                            Me.Height = ScaledPixels
                         Case UpdateDataTypes.ShortInteger
                             dMath_Height = UpdateDataShrtInt
-                            iDoTheMath = Int(dMath_Height * m_Size_Height_Gain) + m_Size_Height_Offset
-                            Me.Height = iDoTheMath
+                            ScaledPixels = Int(dMath_Height * m_Size_Height_Gain) + m_Size_Height_Offset
+                            Me.Height = ScaledPixels
                         Case UpdateDataTypes.UShortInteger
                             dMath_Height = UpdateDataUShrtInt
-                            iDoTheMath = Int(dMath_Height * m_Size_Height_Gain) + m_Size_Height_Offset
-                            Me.Height = iDoTheMath
+                            ScaledPixels = Int(dMath_Height * m_Size_Height_Gain) + m_Size_Height_Offset
+                            Me.Height = ScaledPixels
                         Case UpdateDataTypes.SByteInteger
                             dMath_Height = UpdateDataSByte
-                            iDoTheMath = Int(dMath_Height * m_Size_Height_Gain) + m_Size_Height_Offset
-                            Me.Height = iDoTheMath
+                            ScaledPixels = Int(dMath_Height * m_Size_Height_Gain) + m_Size_Height_Offset
+                            Me.Height = ScaledPixels
                         Case UpdateDataTypes.ByteInteger
                             dMath_Height = UpdateDataByte
-                            iDoTheMath = Int(dMath_Height * m_Size_Height_Gain) + m_Size_Height_Offset
-                            Me.Height = iDoTheMath
+                            ScaledPixels = Int(dMath_Height * m_Size_Height_Gain) + m_Size_Height_Offset
+                            Me.Height = ScaledPixels
                         Case UpdateDataTypes.SingleFloat
-                            iDoTheMath = Int(UpdateDataSglFloat * m_Size_Height_Gain) + m_Size_Height_Offset
-                            Me.Height = iDoTheMath
+                            ScaledPixels = Int(UpdateDataSglFloat * m_Size_Height_Gain) + m_Size_Height_Offset
+                            Me.Height = ScaledPixels
                     End Select
                 Catch ex As Exception
                     Me.Height = m_Size_Height_BadQualityHeight
