@@ -2241,7 +2241,7 @@ DefaultValue(True)> _
             Dim AttemptWrite As Boolean = False
             Dim TagPaths(0) As String
             TagPaths(0) = m_ValueTagPath
-            Dim Value(0) As Object
+            Dim TagValues(0) As Object
             Try
                 ' The written object has the .NET type of the last good update, so the tag
                 ' receives the type it delivered. Before any good update m_LastValueDataType is
@@ -2250,13 +2250,13 @@ DefaultValue(True)> _
                     Case UpdateDataTypes.DoubleFloat
                         Dim ValueDoubleFloat As Double
                         ValueDoubleFloat = e.NewValue
-                        Value(0) = ValueDoubleFloat
+                        TagValues(0) = ValueDoubleFloat
                         AttemptWrite = True
 
                     Case UpdateDataTypes.IntegerNumber
                         Dim ValueIntegerNumber As Integer
                         ValueIntegerNumber = e.NewValue
-                        Value(0) = ValueIntegerNumber
+                        TagValues(0) = ValueIntegerNumber
                         AttemptWrite = True
 
                     Case UpdateDataTypes.LogicalDiscrete
@@ -2265,11 +2265,11 @@ DefaultValue(True)> _
                         ' and 100 both write True, and only 0 or below writes False.
                         If e.NewValue > 0 Then
                             ValueLogicalDiscrete = True
-                            Value(0) = ValueLogicalDiscrete
+                            TagValues(0) = ValueLogicalDiscrete
                             AttemptWrite = True
                         Else
                             ValueLogicalDiscrete = False
-                            Value(0) = ValueLogicalDiscrete
+                            TagValues(0) = ValueLogicalDiscrete
                             AttemptWrite = True
                         End If
 
@@ -2277,19 +2277,19 @@ DefaultValue(True)> _
                         Dim ValueTextString As String
                         ' The position is written as its decimal text, so position 42 writes "42".
                         ValueTextString = e.NewValue.ToString
-                        Value(0) = ValueTextString
+                        TagValues(0) = ValueTextString
                         AttemptWrite = True
 
                     Case UpdateDataTypes.LongInteger
                         Dim ValueLongInteger As Long
                         ValueLongInteger = e.NewValue
-                        Value(0) = ValueLongInteger
+                        TagValues(0) = ValueLongInteger
                         AttemptWrite = True
 
                     Case UpdateDataTypes.ULongInteger
                         Dim ValueULongInteger As ULong
                         ValueULongInteger = e.NewValue
-                        Value(0) = ValueULongInteger
+                        TagValues(0) = ValueULongInteger
                         AttemptWrite = True
 
                     Case UpdateDataTypes.UIntegerNumber
@@ -2297,26 +2297,26 @@ DefaultValue(True)> _
                         ' This is an implicit narrowing conversion. A negative position throws
                         ' OverflowException, the Catch swallows it, and nothing is written.
                         ValueUIntegerNumber = e.NewValue
-                        Value(0) = ValueUIntegerNumber
+                        TagValues(0) = ValueUIntegerNumber
                         AttemptWrite = True
 
                     Case UpdateDataTypes.ShortInteger
                         Dim ValueShortInteger As Short
                         ValueShortInteger = e.NewValue
-                        Value(0) = ValueShortInteger
+                        TagValues(0) = ValueShortInteger
                         AttemptWrite = True
 
                     Case UpdateDataTypes.UShortInteger
                         Dim ValueUShortInteger As UShort
                         ValueUShortInteger = e.NewValue
-                        Value(0) = ValueUShortInteger
+                        TagValues(0) = ValueUShortInteger
                         AttemptWrite = True
 
                     Case UpdateDataTypes.SByteInteger
                         Dim ValueSByteInteger As SByte
                         ' Positions outside -128..127 overflow SByte, so nothing is written.
                         ValueSByteInteger = e.NewValue
-                        Value(0) = ValueSByteInteger
+                        TagValues(0) = ValueSByteInteger
                         AttemptWrite = True
 
                     Case UpdateDataTypes.ByteInteger
@@ -2324,21 +2324,21 @@ DefaultValue(True)> _
                         ' Positions outside 0..255 overflow Byte, so nothing is written. For
                         ' example, 300 writes nothing.
                         ValueByteInteger = e.NewValue
-                        Value(0) = ValueByteInteger
+                        TagValues(0) = ValueByteInteger
                         AttemptWrite = True
 
                     Case UpdateDataTypes.SingleFloat
                         Dim ValueSingleFloat As Single
                         ValueSingleFloat = e.NewValue
-                        Value(0) = ValueSingleFloat
+                        TagValues(0) = ValueSingleFloat
                         AttemptWrite = True
 
                     ' NotSet arrives here, so no good update has yet set the type and the position
                     ' goes out as a Double.
                     Case Else
-                        Dim Value3 As Double
-                        Value3 = e.NewValue
-                        Value(0) = Value3
+                        Dim ValueDoubleFloat As Double
+                        ValueDoubleFloat = e.NewValue
+                        TagValues(0) = ValueDoubleFloat
                         AttemptWrite = True
 
                 End Select
@@ -2353,9 +2353,9 @@ DefaultValue(True)> _
                         Description(0) = m_SetValueOperatorEventDescription
                         Priority(0) = m_SetValueOperatorEventPriority
                         Group(0) = m_SetValueOperatorEventGroup
-                        WriteTags(TagPaths, Value, False, Nothing, True, Description, Priority, Group, "", "")
+                        WriteTags(TagPaths, TagValues, False, Nothing, True, Description, Priority, Group, "", "")
                     Else
-                        WriteTags(TagPaths, Value, "", "")
+                        WriteTags(TagPaths, TagValues, "", "")
                     End If
                 End If
 
