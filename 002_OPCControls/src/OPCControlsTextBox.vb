@@ -1869,9 +1869,6 @@ Imports OPCSystemsInterface
             ForeColorTagV03Last = False
             ForeColorTagV04Last = False
             ForeColorTagV05Last = False
-            '0.4.3
-            'Changed code to set color on Bad Quality of any Tag
-            'Changed code to set color to True only when all Read Tags are not bad.
             If m_ForeColorTagPath <> "" Then
                 If m_ForeColorTagV01Quality Then
                     If m_ForeColorTagV01Value Then
@@ -2394,9 +2391,6 @@ Imports OPCSystemsInterface
             BackColorTagV03Last = False
             BackColorTagV04Last = False
             BackColorTagV05Last = False
-            '0.4.3
-            'Changed code to set color on Bad Quality of any Tag
-            'Changed code to set color to True only when all Read Tags are not bad.
             If m_BackColorTagPath <> "" Then
                 If m_BackgroundTagV01Quality Then
                     If m_BackgroundTagV01Value Then
