@@ -3379,24 +3379,24 @@ Imports OPCSystemsInterface
                     ' Boolean compares as 1 or 0, and a non-numeric string throws and is rejected
                     ' with a message. A value equal to Low or High passes.
                     If SyncStatus AndAlso m_TextSendValueRangeEnable Then
-                        Dim txtvalue As Double
+                        Dim ScaledValue As Double
                         Try
-                            txtvalue = System.Convert.ToDouble(WriteValue)
+                            ScaledValue = System.Convert.ToDouble(WriteValue)
                             If m_TextGain <> 1 Or m_TextOffset <> 0 Then 'scale for gain and offset values
-                                txtvalue = (txtvalue * m_TextGain) + m_TextOffset
+                                ScaledValue = (ScaledValue * m_TextGain) + m_TextOffset
                             End If
                         Catch ex As Exception
                             SyncStatus = False
                             MessageBox.Show(ex.Message, "Error Checking Range", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         End Try
                         Try
-                            If txtvalue < m_TextSendValueRangeLow Then
+                            If ScaledValue < m_TextSendValueRangeLow Then
                                 SyncStatus = False
                                 ' The limit in the message is formatted with the Text float
                                 ' format. A Low of 0 therefore reads "0.000" with the defaults.
                                 MessageBox.Show("The value entered was below the range " & m_TextSendValueRangeLow.ToString(m_TextFormatFloat), "Value Entered is Out of Range", MessageBoxButtons.OK, MessageBoxIcon.Error)
                             End If
-                            If txtvalue > m_TextSendValueRangeHigh Then
+                            If ScaledValue > m_TextSendValueRangeHigh Then
                                 SyncStatus = False
                                 MessageBox.Show("The value entered was above the range " & m_TextSendValueRangeHigh.ToString(m_TextFormatFloat), "Value Entered is Out of Range", MessageBoxButtons.OK, MessageBoxIcon.Error)
                             End If
@@ -3683,22 +3683,22 @@ Imports OPCSystemsInterface
                     ' A value that fails the range check shows a message box, and nothing is
                     ' written.
                     If SyncStatus AndAlso m_TextSendValueRangeEnable Then
-                        Dim txtvalue As Double
+                        Dim ScaledValue As Double
                         Try
-                            txtvalue = System.Convert.ToDouble(WriteValue)
+                            ScaledValue = System.Convert.ToDouble(WriteValue)
                             If m_TextGain <> 1 Or m_TextOffset <> 0 Then 'scale for gain and offset values
-                                txtvalue = (txtvalue * m_TextGain) + m_TextOffset
+                                ScaledValue = (ScaledValue * m_TextGain) + m_TextOffset
                             End If
                         Catch ex As Exception
                             SyncStatus = False
                             MessageBox.Show(ex.Message, "Error Checking Range", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         End Try
                         Try
-                            If txtvalue < m_TextSendValueRangeLow Then
+                            If ScaledValue < m_TextSendValueRangeLow Then
                                 SyncStatus = False
                                 MessageBox.Show("The value entered was below the range " & m_TextSendValueRangeLow.ToString(m_TextFormatFloat), "Value Entered is Out of Range", MessageBoxButtons.OK, MessageBoxIcon.Error)
                             End If
-                            If txtvalue > m_TextSendValueRangeHigh Then
+                            If ScaledValue > m_TextSendValueRangeHigh Then
                                 SyncStatus = False
                                 MessageBox.Show("The value entered was above the range " & m_TextSendValueRangeHigh.ToString(m_TextFormatFloat), "Value Entered is Out of Range", MessageBoxButtons.OK, MessageBoxIcon.Error)
                             End If
