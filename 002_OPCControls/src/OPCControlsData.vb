@@ -695,8 +695,8 @@ Public Class OPCControlsData
             End If
             System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(10)
-            Dim Done1 As Date = Now
-            Dim ElapseTime As System.TimeSpan = Done1.Subtract(Started)
+            Dim Finished As Date = Now
+            Dim ElapseTime As System.TimeSpan = Finished.Subtract(Started)
             ' A negative elapsed time means the clock moved backwards; the loop ends instead of
             ' waiting on a wrong interval.
             If ElapseTime.TotalMilliseconds < 0 Then
@@ -860,7 +860,7 @@ Public Class OPCControlsData
         End If
 
         TimeOutHash = New Hashtable
-        Dim ReturnValues1() As Object = New Object() {}
+        Dim QueuedReplies() As Object = New Object() {}
         ReturnCount = 0
         ' The deadline is taken in UTC, so local clock changes do not stretch it. A Timeout of
         ' 10000 stops 10 seconds after the write, and a clock jump to before writeTime also ends
@@ -881,10 +881,10 @@ Public Class OPCControlsData
             m_SyncReadDataUsed = True
             AddDataControlGUID(CType(TagsToMonitor.ToArray(GetType(String)), String()), m_InstanceGUID & "SyncRead", SyncReadControlUpdateDelegate)
         End If
-        Dim done1 As Date
+        Dim CurrentTime As Date
         Do While TimeOutHash.Count > 0
-            done1 = Date.UtcNow
-            If done1 > Stoptime Or done1 < writeTime Then
+            CurrentTime = Date.UtcNow
+            If CurrentTime > Stoptime Or CurrentTime < writeTime Then
                 'Timed Out
                 For Each de As DictionaryEntry In TimeOutHash
                     Tag = CStr(de.Key)
@@ -896,14 +896,14 @@ Public Class OPCControlsData
             SyncLock m_SyncReadDataQueue.SyncRoot
                 If m_SyncReadDataQueue.Count > 0 Then
                     ReturnCount = m_SyncReadDataQueue.Count
-                    ReturnValues1 = New Object(ReturnCount - 1) {}
-                    m_SyncReadDataQueue.CopyTo(ReturnValues1, 0)
+                    QueuedReplies = New Object(ReturnCount - 1) {}
+                    m_SyncReadDataQueue.CopyTo(QueuedReplies, 0)
                     m_SyncReadDataQueue.Clear()
                 End If
             End SyncLock
             If ReturnCount > 0 Then
                 For i = 0 To (ReturnCount - 1)
-                    ReturnValuesArray = ReturnValues1(i)
+                    ReturnValuesArray = QueuedReplies(i)
                     ReturnValuesCount = ReturnValuesArray.GetLength(0) / 4
                     For ii = 0 To (ReturnValuesCount - 1) Step 1
                         Name = CType(ReturnValuesArray((ii * 4)), String)
