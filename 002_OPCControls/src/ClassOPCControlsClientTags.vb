@@ -761,25 +761,25 @@ Public Class ClassOPCControlsClientTags
         ' elements each. Record k starts at 5 + 4k, so record 2 occupies elements 13 to 16.
         Dim ClientHeaderSize As Integer = 5
         Dim ClientDataSize As Integer = 4
-        Dim clientTagsData2(-1) As ClassClientTagsData
-        Dim clientTagsData2Size As Integer = 0
+        Dim QueuedTagData(-1) As ClassClientTagsData
+        Dim QueuedTagDataCount As Integer = 0
         Dim tagClientsDataSize As Integer
         Dim tagClientsDataType As Integer
         Dim doNotProcess As Boolean
 
         SyncLock clientTagDataQueue.SyncRoot
             If clientTagDataQueue.Count > 0 Then
-                clientTagsData2Size = clientTagDataQueue.Count
-                ReDim clientTagsData2(clientTagsData2Size - 1)
-                clientTagDataQueue.CopyTo(clientTagsData2, 0)
+                QueuedTagDataCount = clientTagDataQueue.Count
+                ReDim QueuedTagData(QueuedTagDataCount - 1)
+                clientTagDataQueue.CopyTo(QueuedTagData, 0)
                 clientTagDataQueue.Clear()
             End If
         End SyncLock
 
-        If clientTagsData2Size > 0 Then
-            For j As Integer = 0 To clientTagsData2Size - 1
+        If QueuedTagDataCount > 0 Then
+            For j As Integer = 0 To QueuedTagDataCount - 1
                 doNotProcess = False
-                ClientTagData = clientTagsData2(j)
+                ClientTagData = QueuedTagData(j)
                 tagClientsData = ClientTagData.tagClientsData
                 NetworkNode = ClientTagData.NetworkNode
                 SystemName = GetNetworkNodeAlias(NetworkNode)
