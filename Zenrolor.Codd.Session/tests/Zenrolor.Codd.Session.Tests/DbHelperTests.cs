@@ -11,7 +11,7 @@ namespace Zenrolor.Codd.Session.Tests
     public class DbHelperTests
     {
         static readonly string ConnStr = Environment.GetEnvironmentVariable("ZENROLOR_TEST_PG")
-            ?? throw new InvalidOperationException("Set ZENROLOR_TEST_PG (source 001_ZenrolorCoddSession/ci-postgres.sh).");
+            ?? throw new InvalidOperationException("Set ZENROLOR_TEST_PG (source Zenrolor.Codd.Session/ci-postgres.sh).");
 
         // A helper as a caller builds one: the caller hands Npgsql's factory to the session.
         static DbHelper NewHelper(string connStr = null) =>
