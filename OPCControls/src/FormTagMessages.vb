@@ -444,7 +444,7 @@ Public Class FormTagMessages
 
     Private Sub MenuItemExpandGroup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemExpandGroup.Click
         EnableTagSelection = False
-        TreeViewTags.SelectedNode.ExpandAll()
+        If TreeViewTags.SelectedNode IsNot Nothing Then TreeViewTags.SelectedNode.ExpandAll()
         EnableTagSelection = True
     End Sub
 
