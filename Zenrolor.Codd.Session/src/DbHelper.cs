@@ -295,10 +295,10 @@ namespace Zenrolor.Codd.Session
                 // ToDbDataReader clears parameters in its finally block. Because the reader is
                 // already executing, the query is unaffected.
                 DbDataReader read = this.ToDbDataReader();
-                // A null reader means ExecuteReader failed and was logged. An empty table is
-                // returned instead of throwing.
+                // A null reader means ExecuteReader failed and was logged. The failure is thrown,
+                // so it does not look like a query with no rows.
                 if(read == null)
-                    return new DataTable();
+                    throw new DataException("获取DataReader失败!");
 
                 // Loading with Upsert fills the new table row by row. Load also closes the reader,
                 // so the connection can then be released by AutoCloseConnection.

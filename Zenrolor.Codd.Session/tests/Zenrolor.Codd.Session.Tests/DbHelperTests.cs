@@ -137,7 +137,7 @@ namespace Zenrolor.Codd.Session.Tests
                 db.CommandText = "SELECT 1";
                 Assert.Null(db.ToDbDataReader());
                 db.CommandText = "SELECT 1";
-                Assert.Empty(db.ToDataTable().Rows);
+                Assert.Throws<DataException>(() => db.ToDataTable());
             }
             finally
             {
