@@ -50,10 +50,12 @@ Public Class FormTagMessages
             Return MyTagMessages
         End Get
         Set(ByVal Value As ClassScrollingTextTag())
-            ' Always starts from an empty array, so a Nothing value clears the list. The Exit also
-            ' skips RefreshPenList, so in that case the list view keeps its old rows.
+            ' Always starts from an empty array, so a Nothing value clears the list and its rows.
             m_TagMessages = New ClassScrollingTextTag() {}
-            If Value Is Nothing Then Exit Property
+            If Value Is Nothing Then
+                RefreshPenList()
+                Exit Property
+            End If
             If m_TagMessages Is Nothing Then
                 m_TagMessages = New ClassScrollingTextTag() {}
             End If
@@ -348,6 +350,8 @@ Public Class FormTagMessages
             m_LastSelectedOPCSystemsVersion = mOPCSystems.GetVersion
         Catch ex As Exception
             m_LastSelectedOPCSystemsVersion = 0
+            ' Dropped, so the next call for this node connects again.
+            mOPCSystems = Nothing
             Return False
         End Try
         GetParameterStrings()

@@ -100,4 +100,19 @@ Public Class EditorTests
             Assert.True(WaitUntil(Function() st.Text.StartsWith("Recipe Index 7  -  ")), st.Text)
         End Using
     End Sub
+
+    ' The tag message form drops the rows of a list set to Nothing, and a node that could not
+    ' be reached is tried again, not taken as connected.
+    <Fact>
+    Public Sub TagMessagesFormForgetsClearedListAndFailedNode()
+        Using d As New FormTagMessages
+            d.TagMessages = {New ClassScrollingTextTag With {.TagPath = "Tank.Level.Value"}}
+            d.TagMessages = Nothing
+            Assert.Equal(0, d.ListViewTrendPointsToAdd.Items.Count)
+            ' Nothing listens on 127.0.0.2: the stand-in service binds 127.0.0.1 only.
+            Dim connect = Function() CBool(GetType(FormTagMessages).GetMethod("GetOPCSystemsService", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(d, New Object() {"127.0.0.2"}))
+            Assert.False(connect())
+            Assert.False(connect())
+        End Using
+    End Sub
 End Class
