@@ -1252,7 +1252,7 @@ NetworkNodePreparationComplete:
     End Sub
 
     Private Sub MenuItemCollapsGroup_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItemCollapsGroup.Click
-        Me.TreeViewTags.SelectedNode.Collapse()
+        If Me.TreeViewTags.SelectedNode IsNot Nothing Then Me.TreeViewTags.SelectedNode.Collapse()
 
     End Sub
 

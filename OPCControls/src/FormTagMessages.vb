@@ -453,7 +453,7 @@ Public Class FormTagMessages
     End Sub
 
     Private Sub MenuItemCollapsGroup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemCollapsGroup.Click
-        TreeViewTags.SelectedNode.Collapse()
+        If TreeViewTags.SelectedNode IsNot Nothing Then TreeViewTags.SelectedNode.Collapse()
     End Sub
 
     Private Sub MenuItemAddTagMessage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemAddTagMessage.Click

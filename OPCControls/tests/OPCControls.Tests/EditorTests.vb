@@ -115,4 +115,15 @@ Public Class EditorTests
             Assert.False(connect())
         End Using
     End Sub
+
+    ' Both browse forms take Expand Group and Collapse Group with no tag node selected.
+    <Fact>
+    Public Sub BrowseFormsExpandAndCollapseGroupWithNoNodeSelected()
+        Using b As New FormBrowseTagParameterOPCControls, d As New FormTagMessages
+            b.MenuItemExpandGroup.PerformClick()
+            b.MenuItemCollapsGroup.PerformClick()
+            d.MenuItemExpandGroup.PerformClick()
+            d.MenuItemCollapsGroup.PerformClick()
+        End Using
+    End Sub
 End Class
